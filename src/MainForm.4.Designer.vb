@@ -1,0 +1,65 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MoveChapterToNowButton As System.Windows.Forms.Button
+    Friend WithEvents InputFilesTabPageEX As Dotnetrix.Controls.TabPageEX
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents AlbumArtistTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents GroupingTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents YearTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents DiscMTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents DiscNTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TrackMTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TrackNTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents CopyrightTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents GenreComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents ClearAllChapterImagesButton As System.Windows.Forms.Button
+    Friend WithEvents AddChapterImageButton As System.Windows.Forms.Button
+    Friend WithEvents RemoveChapterImageButton As System.Windows.Forms.Button
+    Friend WithEvents AddImageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoveImageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ClearAllImagesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveProjectFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenProjectFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CheckForUpdatesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewProjectToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents SaveProjectAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InputFilesContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GetFilePropToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportMetadataFromFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GetFileInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MetaDataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PlayerChapterListComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents PlayerTrackBar As ChapterAndVerse.XComponent.SliderBar.AppleStyleTrackBar
+    Friend WithEvents PlayerPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents ZeroTimeLabel As System.Windows.Forms.Label
+    Friend WithEvents TotalTimeLabel As System.Windows.Forms.Label
+    Friend WithEvents TimeLabel As System.Windows.Forms.Label
+    Friend WithEvents PlayerTitleLabel As System.Windows.Forms.Label
+    Friend WithEvents PlayerPlayPauseControlsButton As ChapterAndVerse.PlayerControlsButton
+    Friend WithEvents PlayImageList As System.Windows.Forms.ImageList
+    Friend WithEvents FFImageList As System.Windows.Forms.ImageList
+    Friend WithEvents RevImageList As System.Windows.Forms.ImageList
+    Friend WithEvents RevPlayerControlsButton As ChapterAndVerse.PlayerControlsButton
+    Friend WithEvents FFPlayerControlsButton As ChapterAndVerse.PlayerControlsButton
+    Friend WithEvents PauseImageList As System.Windows.Forms.ImageList
+    Friend WithEvents PlayerChapterListButton As ChapterAndVerse.PlayerControlsButton
+    Friend WithEvents PlayerChapterCBImageList As System.Windows.Forms.ImageList
+    Friend WithEvents PlayerLogoPictureBox As System.Windows.Forms.PictureBox
+
+    Friend WithEvents FileNum As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents FileName As System.Windows.Forms.DataGridViewTextBoxColumn
+End Class

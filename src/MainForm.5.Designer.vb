@@ -1,0 +1,55 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents NewProjectToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenProjectToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveProjectToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveProjectAsToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ViewLogToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OptionsToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ContentsToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ImportChaptersToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportChaptersToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImportMetadataFromXMLToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportMetadataToXMLToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportArtworkToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ClearArtworkButton As System.Windows.Forms.Button
+    Friend WithEvents ClearAllMetadataButton As System.Windows.Forms.Button
+    Friend WithEvents ViewProjectInfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewProjectInfoToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AxWindowsMediaPlayer1 As AxWMPLib.AxWindowsMediaPlayer
+    Friend WithEvents ChaptersContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents SetChapterPropertiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Number As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents StartTime As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ChapterName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ChapterType As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Sequence As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents SetValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents SpecialPrefix As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ChapterImage As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents ImageFileName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents MyDropTimer As System.Windows.Forms.Timer
+    Friend WithEvents TestEncoderSettingsButton As System.Windows.Forms.Button
+    Friend WithEvents MRUToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DownLoadMetadataButton As System.Windows.Forms.Button
+    Friend WithEvents DownloadMetadataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DownloadMetadataToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExtractFromFilesCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ExtractionGroupBoxEX As Dotnetrix.Controls.GroupBoxEX
+    Friend WithEvents theMRUList As MyMRUList
+    Friend WithEvents Length As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents AudioLength As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents SortGroupBoxEX As Dotnetrix.Controls.GroupBoxEX
+    Friend WithEvents DoNotSortRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents DescendingRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents AscendingRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents AutobuildTimer As System.Windows.Forms.Timer
+End Class
