@@ -175,7 +175,7 @@ Public Class AudibleMetadataProvider
         End If
 
         Try
-            Dim MyAudibleResponse() = MyWebClient.UploadValues( _
+            Dim MyAudibleResponse = MyWebClient.UploadValues( _
                 "http://www.audible.com/search", nvc)
             ' ASCII decoding turns any byte above 127 into '?'. Accented characters in titles and
             ' names therefore arrive changed, which feeds into the similarity scores later.

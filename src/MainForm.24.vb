@@ -18,7 +18,6 @@ Partial Public Class MainForm
     ''' </summary>
     Const WM_SYSCOMMAND As Integer = &H112
     Const SC_CONTEXTHELP As Integer = &HF180
-    Public Declare Auto Function SendMessage Lib "user32" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Int32
 
     ''' <summary>
     ''' Rebuilds the player's chapter list from the grid, one combo item per grid row in row order,

@@ -13,12 +13,6 @@ Partial Public Class MainForm
 	
 	
 	''' <summary>
-	''' Counts the bytes of a zero-terminated ANSI string at the given address, stopping at the
-	''' first zero byte. PointerToString uses this count as the number of bytes to copy.
-	''' </summary>
-	Declare Function lstrlenA Lib "kernel32" (ByVal lpString As IntPtr) As Integer
-	
-	''' <summary>
 	''' Lists every access rule on the directory, including inherited ones, by account name, and
 	''' shows the list in a message box. The result becomes True as soon as any rule carries
 	''' FullControl or WriteData. The Allow or Deny type of a rule is only printed and does not

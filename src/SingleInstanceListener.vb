@@ -33,7 +33,7 @@ Public Class SingleInstanceListener
     '''</summary>
     ''' <remarks></remarks>
     Public Sub New()
-        ' The pipe name defaults to the assembly's type library GUID followed by its major and
+        ' The pipe name defaults to the assembly's GUID (its GuidAttribute) followed by its major and
         ' minor version, so copies that share major.minor also share one pipe.
         Me.New(GetAppIDName(System.Reflection.Assembly.GetExecutingAssembly))
     End Sub
@@ -174,7 +174,7 @@ Public Class SingleInstanceListener
     Private Shared Function GetAppIDName(ByVal assemb As Reflection.Assembly) As String
 
         Dim version() As String = assemb.GetName.Version.ToString().Split(New Char() {CChar(".")})
-        Return Marshal.GetTypeLibGuidForAssembly(assemb).ToString() + version(0) + "." + version(1)
+        Return DirectCast(assemb.GetCustomAttributes(GetType(GuidAttribute), False)(0), GuidAttribute).Value + version(0) + "." + version(1)
 
     End Function
 
