@@ -514,15 +514,15 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Hours, minutes and seconds are multiplied by DefaultTimeScale while the last three digits
-    ''' are added unscaled, so with a scale of 1000 this gives the same result as
-    ''' GetDefaultLengthFromTimeCode.
+    ''' Hours, minutes and seconds are multiplied by DefaultTimeScale and the last three digits,
+    ''' thousandths of a second, are scaled to it too, so with a scale of 1000 this gives the same
+    ''' result as GetDefaultLengthFromTimeCode.
     ''' </summary>
     Private Function GetLengthFromTimeCode(ByVal MyTimeCode As String, ByVal DefaultTimeScale As Long) As Long
         Dim HourPart As Long = Integer.Parse(Mid(MyTimeCode, 1, 2)) * 3600 * DefaultTimeScale
         Dim MinutePart As Long = Integer.Parse(Mid(MyTimeCode, 4, 2)) * 60 * DefaultTimeScale
         Dim SecondsPart As Long = Integer.Parse(Mid(MyTimeCode, 7, 2)) * DefaultTimeScale
-        Dim MillisecondPart As Long = Integer.Parse(Mid(MyTimeCode, 10, 3))
+        Dim MillisecondPart As Long = Integer.Parse(Mid(MyTimeCode, 10, 3)) * DefaultTimeScale \ 1000
         Return HourPart + MinutePart + SecondsPart + MillisecondPart
     End Function
 

@@ -292,15 +292,27 @@ Partial Public Class MetadataHelper
 
         Else
 
-            MyMetadataProvider.AddSearchParameter("Title", Args.SearchTitle)
-            MyMetadataProvider.AddSearchParameter("Authors", Args.SearchAuthor)
-            MyMetadataProvider.AddSearchParameter("Duration", Args.CurrentDuration)
+            ' Each provider runs only when its Options check box (UseOverdrive, UseAudible) is on.
+            If My.Settings.UseOverdrive Then
+                MyOverDriveMetadataProvider.AddSearchParameter("Title", Args.SearchTitle)
+                MyOverDriveMetadataProvider.AddSearchParameter("Authors", Args.SearchAuthor)
+                MyOverDriveMetadataProvider.AddSearchParameter("Duration", Args.CurrentDuration)
+                MyOverDriveMetadataProvider.MaxMetadataRecordReturns = 10
+                MetadataBackgroundWorker.ReportProgress(0)
+                MyOverDriveMetadataProvider.PerformQuery()
+            End If
 
-            MyMetadataProvider.MaxMetadataRecordReturns = 10
+            If My.Settings.UseAudible And Not MetadataBackgroundWorker.CancellationPending Then
+                MyMetadataProvider.AddSearchParameter("Title", Args.SearchTitle)
+                MyMetadataProvider.AddSearchParameter("Authors", Args.SearchAuthor)
+                MyMetadataProvider.AddSearchParameter("Duration", Args.CurrentDuration)
 
-            MetadataBackgroundWorker.ReportProgress(50)
+                MyMetadataProvider.MaxMetadataRecordReturns = 10
 
-            MyMetadataProvider.PerformQuery()
+                MetadataBackgroundWorker.ReportProgress(50)
+
+                MyMetadataProvider.PerformQuery()
+            End If
 
             If MetadataBackgroundWorker.CancellationPending Then
 
