@@ -10,6 +10,12 @@ Public Class DLLStatus
 
     Private Declare Function FreeLibrary Lib "kernel32" (ByVal hLibModule As IntPtr) As Boolean
 
+    ''' <summary>LoadLibrary handles at or below this value are error codes (Win32).</summary>
+    Private Const HINSTANCE_ERROR As Integer = 32
+
+    ''' <summary>FormatMessage flag: look the message up in the system's message table (Win32).</summary>
+    Private Const FORMAT_MESSAGE_FROM_SYSTEM As Integer = &H1000
+
     ''' <summary>
     ''' The library is loaded and then freed straight away, so the call only tests whether loading
     ''' succeeds and leaves nothing loaded. A handle above HINSTANCE_ERROR counts as success; any

@@ -29,7 +29,7 @@ Public Class Form1
             Filenames = Me.OpenFileDialog1.FileNames
             Dim ConversionSuccess As Boolean
             Dim s As String
-            ConversionSuccess = Converter.ConvertSingleFiles(Filenames, Me.ProgressBar1, Me.FileStatusLabel, Me, "C:\My AudioBooks\")
+            ConversionSuccess = Converter.ConvertSingleFiles(Filenames, Me.ProgressBar1, Me.FileStatusLabel, Me, My.Settings.KeepiTunesOpenAfterConversion, "C:\My AudioBooks\")
 
             If ConversionSuccess Then
                 s = String.Join(vbCrLf, Filenames)

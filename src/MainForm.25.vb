@@ -107,7 +107,7 @@ Partial Public Class MainForm
 		ascii = System.Text.Encoding.ASCII
 		unicode = System.Text.Encoding.Unicode
 		unicodeBytes = unicode.GetBytes(InString)
-		asciiBytes = Text.Encoding.Convert(unicode, ascii, unicodeBytes)
+		asciiBytes = System.Text.Encoding.Convert(unicode, ascii, unicodeBytes)
 		
 		ReDim asciiChars(ascii.GetCharCount(asciiBytes, 0, asciiBytes.Length))
 		
@@ -131,7 +131,7 @@ Partial Public Class MainForm
 		ascii = System.Text.Encoding.Default
 		unicode = System.Text.Encoding.Unicode
 		unicodeBytes = unicode.GetBytes(InString)
-		asciiBytes = Text.Encoding.Convert(unicode, ascii, unicodeBytes)
+		asciiBytes = System.Text.Encoding.Convert(unicode, ascii, unicodeBytes)
 		
 		ReDim asciiChars(ascii.GetCharCount(asciiBytes, 0, asciiBytes.Length))
 		
@@ -154,7 +154,7 @@ Partial Public Class MainForm
 		utf8 = System.Text.Encoding.UTF8
 		unicode = System.Text.Encoding.Unicode
 		unicodeBytes = unicode.GetBytes(InString)
-		utf8Bytes = Text.Encoding.Convert(unicode, utf8, unicodeBytes)
+		utf8Bytes = System.Text.Encoding.Convert(unicode, utf8, unicodeBytes)
 		
 		ReDim utf8Chars(utf8.GetCharCount(utf8Bytes, 0, utf8Bytes.Length))
 		
@@ -264,7 +264,7 @@ Partial Public Class MainForm
             N = N + 1
         Next
 
-        SpecialUTF8toUnicode = Encoding.Unicode.GetString(Text.Encoding.Convert(Encoding.UTF8, Encoding.Unicode, unicodeChars))
+        SpecialUTF8toUnicode = Encoding.Unicode.GetString(System.Text.Encoding.Convert(Encoding.UTF8, Encoding.Unicode, unicodeChars))
     End Function
 	
     ''' <summary>
@@ -272,7 +272,7 @@ Partial Public Class MainForm
     ''' holds the same text as the input, because the bytes were produced from it.
     ''' </summary>
     Private Function UTF8toUnicode(ByVal MyUTF8 As String) As String
-        UTF8toUnicode = Encoding.Unicode.GetString(Text.Encoding.Convert(Encoding.UTF8, Encoding.Unicode, Encoding.UTF8.GetBytes(MyUTF8)))
+        UTF8toUnicode = Encoding.Unicode.GetString(System.Text.Encoding.Convert(Encoding.UTF8, Encoding.Unicode, Encoding.UTF8.GetBytes(MyUTF8)))
 	End Function
 	
 	''' <summary>

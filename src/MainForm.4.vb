@@ -253,7 +253,7 @@ Partial Public Class MainForm
         RowCounter = 1 + InputFilesGridView.RowCount
 
         ctr = 0
-        For Each filename In FileNamesToAdd
+        For Each filename As String In FileNamesToAdd
             CurrentFilepath = filename
             CurrentFilename = My.Computer.FileSystem.GetName(CurrentFilepath)
             CurrentFileIncrement = CurrentFileIncrement + 1

@@ -13,13 +13,13 @@ Public Class WMA_Info
     ''' Compared against the first GUID read from the file; any other value makes IsWMA return
     ''' False.
     ''' </summary>
-    Dim hdrGUID As Guid
+    Dim hdrGUID As Guid = New Guid("75B22630-668E-11CF-A6D9-00AA0062CE6C")
     Dim AudioGUID As Guid
     ''' <summary>
     ''' Each header object's GUID is compared with this one, and the first match is treated as the
     ''' codec list.
     ''' </summary>
-    Dim CodecListGUID As Guid
+    Dim CodecListGUID As Guid = New Guid("86D15240-311D-11D0-A3A4-00A0C90348F6")
     ''' <summary>
     ''' Returns True if a file is a Windows Media Audio file
     ''' </summary>

@@ -706,7 +706,7 @@ Public Class iTEncoder
                 Delay(1)
                 ConnectToiTunes(MyForm)
                 Delay(1)
-                Runtime.InteropServices.Marshal.ReleaseComObject(iTunesApp)
+                If Runtime.InteropServices.Marshal.IsComObject(iTunesApp) Then Runtime.InteropServices.Marshal.ReleaseComObject(iTunesApp)
             End If
 
             ' Cancel in the conversion dialog reaches the caller only here, after all cleanup
@@ -1010,7 +1010,7 @@ Public Class iTEncoder
 
                     Next
 
-                    Runtime.InteropServices.Marshal.ReleaseComObject(PriorEncoder)
+                    If Runtime.InteropServices.Marshal.IsComObject(PriorEncoder) Then Runtime.InteropServices.Marshal.ReleaseComObject(PriorEncoder)
                     iTunesApp.CurrentEncoder = PriorEncoder
 
                     MyProgressBar.Value = 0
@@ -1030,7 +1030,7 @@ Public Class iTEncoder
                     Delay(1)
                     ConnectToiTunes(MyForm)
                     Delay(1)
-                    Runtime.InteropServices.Marshal.ReleaseComObject(iTunesApp)
+                    If Runtime.InteropServices.Marshal.IsComObject(iTunesApp) Then Runtime.InteropServices.Marshal.ReleaseComObject(iTunesApp)
                 End If
 
             End If
