@@ -10,51 +10,43 @@
 int lstrlenA(const char *s) { return s ? (int)strlen(s) : 0; }
 
 /* Directory of the running program: the first ".exe" argument on Mono's command line. */
-static int exedir(char *dir, size_t n)
+static void exedir(char *dir, size_t n)
 {
-    char buf[8192]; size_t len;
+    char buf[8192];
+    size_t len;
     FILE *fp = fopen("/proc/self/cmdline", "rb");
-    if (!fp) return 0;
+    snprintf(dir, n, ".");
+    if (!fp) return;
     len = fread(buf, 1, sizeof buf - 1, fp);
     fclose(fp);
     buf[len] = 0;
     for (char *a = buf; a < buf + len; a += strlen(a) + 1) {
         size_t l = strlen(a);
+        char *slash = strrchr(a, '/');
         if (l > 4 && !strcasecmp(a + l - 4, ".exe")) {
-            char *slash = strrchr(a, '/');
-            if (slash) snprintf(dir, n, "%.*s", (int)(slash - a), a); else snprintf(dir, n, ".");
-            return 1;
+            if (slash) snprintf(dir, n, "%.*s", (int)(slash - a), a);
+            return;
         }
     }
-    return 0;
 }
 
-/* Loads the library as given, then beside the program; Windows names ("x.dll", backslashes) are
- * also tried in their Linux forms ("x.so", "libx.so"). */
+/* A bare name is looked for as Windows does: beside the program, in the current directory, then
+ * on the system's search path. Backslashes in a path become slashes. */
 void *LoadLibrary(const char *name)
 {
-    char path[8400], base[4096], dir[4096], cand[3][4200];
+    char path[4096], dir[4096], full[8200];
     void *h;
     if (!name || !*name) return NULL;
     snprintf(path, sizeof path, "%s", name);
     for (char *p = path; *p; p++) if (*p == '\\') *p = '/';
-    if ((h = dlopen(path, RTLD_LAZY))) return h;
-    const char *b = strrchr(path, '/') ? strrchr(path, '/') + 1 : path;
-    snprintf(base, sizeof base, "%s", b);
-    char *dot = strrchr(base, '.');
-    int stem = dot && !strcasecmp(dot, ".dll") ? (int)(dot - base) : (int)strlen(base);
-    snprintf(cand[0], sizeof cand[0], "%s", base);
-    snprintf(cand[1], sizeof cand[1], "%.*s.so", stem, base);
-    snprintf(cand[2], sizeof cand[2], "lib%.*s.so", stem, base);
-    int havedir = exedir(dir, sizeof dir);
-    for (int i = 0; i < 3; i++) {
-        if (havedir) {
-            snprintf(path, sizeof path, "%s/%s", dir, cand[i]);
-            if ((h = dlopen(path, RTLD_LAZY))) return h;
-        }
-        if (i && (h = dlopen(cand[i], RTLD_LAZY))) return h;
+    if (!strchr(path, '/')) {
+        exedir(dir, sizeof dir);
+        snprintf(full, sizeof full, "%s/%s", dir, path);
+        if ((h = dlopen(full, RTLD_LAZY))) return h;
+        snprintf(full, sizeof full, "./%s", path);
+        if ((h = dlopen(full, RTLD_LAZY))) return h;
     }
-    return NULL;
+    return dlopen(path, RTLD_LAZY);
 }
 
 int FreeLibrary(void *h) { return h && dlclose(h) == 0; }
