@@ -46,12 +46,11 @@ Public Class SingleInstanceListener
         ' to it from its worker thread. If there is no context, posts go to the thread pool.
         Me.m_sync = AsyncOperationManager.CreateOperation(Nothing)
 
-        'make sure no one else is connected
-        If Not IsFirstInstance() Then
+        'make sure no one else is connected: a first copy that answers takes the arguments
+        If Me.Notify(GetArgsAsXML) OrElse Not IsFirstInstance() Then
 
             ' A later copy hands its arguments to the first copy and then ends its own process
             ' with End, so code after New never runs in that copy.
-            Me.Notify(GetArgsAsXML)
             End
 
         End If
@@ -118,11 +117,16 @@ Public Class SingleInstanceListener
         Loop While (InitServer())
     End Sub
 
-    Private Sub Notify(ByVal [message] As String)
+    Private Function Notify(ByVal [message] As String) As Boolean
 
         Using cp As New System.IO.Pipes.NamedPipeClientStream(Me.m_Name)
-            ' Connect has no timeout and waits until the first copy's server is listening.
-            cp.Connect()
+            ' Connect waits half a second for a first copy's server; with none there is no one
+            ' to tell.
+            Try
+                cp.Connect(500)
+            Catch ex As Exception
+                Return False
+            End Try
 
             Using sw As New System.IO.StreamWriter(cp)
                 sw.AutoFlush = True
@@ -131,8 +135,9 @@ Public Class SingleInstanceListener
                 sw.WriteLine(message)
             End Using
         End Using
+        Return True
 
-    End Sub
+    End Function
 
 
     Private Sub OnStartUpNextInstanceCallback(ByVal args As Object)

@@ -9,6 +9,12 @@ Namespace My
         Private WithEvents singleinst As New SingleInstanceListener()
 
         Private Sub singleinst_startupnextinstance(ByVal sender As Object, ByVal e As Global.Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles singleinst.StartUpNextInstance
+            ' The listener was made before the window's thread had its context, so its event comes
+            ' on a worker thread: the window and My.Forms are the window thread's.
+            If Me.MainForm.InvokeRequired Then
+                Me.MainForm.Invoke(Sub() singleinst_startupnextinstance(sender, e))
+                Return
+            End If
             ' Shows the window and restores it from minimized before bringing it forward, so a
             ' hidden or minimized window comes back to the front.
             Me.MainForm.Visible = True

@@ -25,6 +25,10 @@ Friend Module Program
                     setup.ApplicationBase = folder & IO.Path.DirectorySeparatorChar
                     Environment.CurrentDirectory = folder
                     UiThread = New Thread(Sub()
+                                              ' As My.MyApplication starts it: the application (and its
+                                              ' single-instance listener) first, then its main window.
+                                              Dim app = ChapterAndVerse.My.MyProject.Application
+                                              app.GetType().GetMethod("OnCreateMainForm", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(app, Nothing)
                                               Main = ChapterAndVerse.My.MyProject.Forms.MainForm
                                               AddHandler Main.Shown, Sub() Shown.Set()
                                               AddHandler Application.ThreadException, Sub(o, e) Failures.Add(e.Exception)
