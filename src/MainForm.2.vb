@@ -189,6 +189,7 @@ Partial Public Class MainForm
 
         'Let the form see key presses before its controls
         KeyPreview = True
+        AddChapterNowToolStripMenuItem.ShortcutKeys = My.Settings.AddChapterNowHotKey
 
         'Set the default value on the interval control
         'from the setting
