@@ -140,10 +140,10 @@ Partial Public Class MainForm
                                     If Not File.Exists(sInputFileRow(1)) Then
                                         Dim myPath As String = ""
                                         ' Example: project "D:\Proj\b.cvp" and stored name
-                                        ' "C:\Old\clip.m4v" give "D:\Proj" & "\" & "clip.m4v" =
+                                        ' "C:\Old\clip.m4v" give "D:\Proj" joined with "clip.m4v" =
                                         ' "D:\Proj\clip.m4v". The stored path is replaced only if
                                         ' this file exists.
-                                        myPath = CStr(ProjectPath.TrimEnd("\"c)) & "\" & Path.GetFileName(sInputFileRow(1))
+                                        myPath = Path.Combine(ProjectPath, Path.GetFileName(sInputFileRow(1)))
                                         If File.Exists(myPath) Then
                                             sInputFileRow(1) = myPath
                                         End If
@@ -249,7 +249,7 @@ Partial Public Class MainForm
                                             ' Same project-folder fallback as for input files.
                                             ' Example: "C:\Old\ch1.png" in a project at "D:\Proj"
                                             ' becomes "D:\Proj\ch1.png" if that file exists.
-                                            myFilename = CStr(ProjectPath.TrimEnd("\"c)) & "\" & Path.GetFileName(sChapterDataRow(7))
+                                            myFilename = Path.Combine(ProjectPath, Path.GetFileName(sChapterDataRow(7)))
                                             If File.Exists(myFilename) Then
                                                 sChapterDataRow(7) = myFilename
                                             End If
