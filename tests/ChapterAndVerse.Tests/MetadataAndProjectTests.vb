@@ -143,6 +143,30 @@ Public Class MetadataAndProjectTests
     End Sub
 
     <Fact>
+    Public Sub ConversionThroughITunesUsesTheEncoderSettingsOfTheOptions()
+        Dim song = MakeAudio("convert.mp3", 3, "-ac 1 -c:a libmp3lame")
+        Dim converted = Path.ChangeExtension(song, ".m4a")
+        File.Delete(converted)
+        Run(Sub(f)
+                Settings.AACPreset = 3
+                Settings.StereoBitRateIndex = 7
+                Settings.SampleRateIndex = 0
+                Settings.ChannelsIndex = 2
+            End Sub)
+        Answering("No", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick()))
+        ' As with an iTunes never started, a new HOME has no encoder preferences until the first
+        ' conversion starts iTunes; the program then asks for the files to be added again.
+        For attempt = 1 To 2
+            If Run(Function(f) f.InputFilesGridView.RowCount) = 0 Then Answering("Yes - Convert", Sub() CallMember("AddFiles", New Object() {New String() {song}}))
+        Next
+        Assert.Equal(converted, Run(Function(f) CStr(f.InputFilesGridView.Rows(0).Cells(1).Value)))
+        Dim probe = Process.Start(New ProcessStartInfo("ffprobe", "-v error -show_entries stream=channels,bit_rate -of csv=p=0 """ & converted & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim facts = probe.StandardOutput.ReadToEnd().Trim().Split(","c)
+        Assert.Equal("2", facts(0))
+        Assert.InRange(CInt(facts(1)), 56000, 72000)
+    End Sub
+
+    <Fact>
     Public Sub AboutShowsTheProgramsVersion()
         Dim version = GetType(ChapterAndVerse.MainForm).Assembly.GetName().Version.ToString()
         Assert.Contains("Version " & version, Answering("OK", Sub() Run(Sub(f) f.AboutToolStripMenuItem.PerformClick())).Single())
