@@ -15,7 +15,7 @@ Public Class StartTests
                             Dim second = Process.Start(New ProcessStartInfo("mono", """" & exe & """ """ & project & """") With {.UseShellExecute = False})
                             Assert.True(second.WaitForExit(30000))
                             Dim deadline = Now.AddSeconds(20)
-                            While Run(Function(f) f.InputFilesGridView.RowCount) = 0 AndAlso Now < deadline
+                            While Run(Function(f) f.InputFilesGridView.RowCount = 0 OrElse f.AutoBuildInProcess) AndAlso Now < deadline
                                 Threading.Thread.Sleep(200)
                             End While
                         End Sub)
