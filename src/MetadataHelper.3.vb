@@ -302,7 +302,7 @@ Partial Public Class MetadataHelper
                 MyOverDriveMetadataProvider.PerformQuery()
             End If
 
-            If My.Settings.UseAudible And Not MetadataBackgroundWorker.CancellationPending Then
+            If My.Settings.UseAudible Then
                 MyMetadataProvider.AddSearchParameter("Title", Args.SearchTitle)
                 MyMetadataProvider.AddSearchParameter("Authors", Args.SearchAuthor)
                 MyMetadataProvider.AddSearchParameter("Duration", Args.CurrentDuration)
