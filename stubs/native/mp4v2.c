@@ -14,7 +14,7 @@ typedef struct { int src; int64_t pos; uint32_t size, dur; uint8_t *data; int sy
 typedef struct { int64_t dur; char title[1025]; } Chapter;
 enum { R_MEDIA, R_CHAPTERS };
 typedef struct {
-    uint32_t id, ts; char kind[5]; int role;
+    uint32_t id, ts; char kind[5]; int role; uint32_t avgbr;
     AVCodecParameters *par;
     Sample *s; int n, cap;
 } Track;
@@ -285,7 +285,8 @@ static uint32_t tkhdid(uint8_t *trak)
 
 /* After muxing (moov last in the file, so it may grow): names chapter image sample entries 'jpeg'
  * as QuickTime expects and lists them in the audio track's chapter reference, writes the tool
- * tag that was set (the muxer puts its own name there), and adds the Encoding Params tag. */
+ * tag that was set (the muxer puts its own name there), puts the average bit rate that was set in
+ * the audio track's esds (the muxer writes the one it measures), and adds the Encoding Params tag. */
 static int fixup(File *f, const char *tmp)
 {
     FILE *fp = fopen(tmp, "r+b"); TopBox mv;
@@ -312,6 +313,20 @@ static int fixup(File *f, const char *tmp)
         if (!hd || memcmp(hd + 16, "soun", 4) || !ch) continue;
         int64_t chain[] = { 0, t - m, boxpath(t, "tref") - m, ch - m };
         m = splice(m, &mv.size, chain, 4, ch + rd32(ch) - m, 0, ids, nid);
+        break;
+    }
+    Track *au = NULL; /* the average bit rate set on the audio track goes in its esds */
+    for (int i = 0; !au && i < f->ntr; i++) if (!strcmp(f->tr[i].kind, "soun")) au = &f->tr[i];
+    for (uint8_t *t = m + 8; au && au->avgbr && (t = child(t, m + mv.size, "trak")); t += rd32(t)) {
+        uint8_t *sd = boxpath(t, "mdia/minf/stbl/stsd"), *es, *p;
+        if (!sd || rd32(sd) < 24 || memcmp(sd + 20, "mp4a", 4) || !(es = child(sd + 52, sd + 16 + rd32(sd + 16), "esds"))) continue;
+        p = es + 12;
+        if (*p++ != 0x03) continue;
+        while (*p++ & 0x80) ;
+        p += 3;
+        if (*p++ != 0x04) continue;
+        while (*p++ & 0x80) ;
+        wr32(p + 9, au->avgbr); /* objectType, streamType, bufferSize, maxBitrate, avgBitrate */
         break;
     }
     uint8_t *ilst = boxpath(m, "udta/meta/ilst");
@@ -599,7 +614,7 @@ int MP4SetTrackIntegerProperty(int h, uint32_t id, const char *name, int64_t val
     File *f = get(h); Track *t = trk(f, id);
     if (!t || !f->writable) return 0;
     if (prop(name, "mdia.minf.stbl.stsd.*.esds.decConfigDescr.avgBitrate")) {
-        t->par->bit_rate = value; /* the muxer writes the average it measures from the samples */
+        t->avgbr = (uint32_t)value; f->dirty = 1; /* fixup puts it in the esds the muxer writes */
         return 1;
     }
     if (prop(name, "mdia.minf.stbl.stsd.jpeg.width")) { t->par->width = (int)value; f->dirty = 1; return 1; }

@@ -67,13 +67,14 @@ Friend Module Program
         Run(Sub(f)
                 timer = New Windows.Forms.Timer With {.Interval = 300}
                 AddHandler timer.Tick, Sub()
-                                           For Each open As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                           For Each open As Form In Application.OpenForms.Cast(Of Form).Reverse().ToArray() ' the newest dialog first
                                                If open Is f OrElse Not open.Modal OrElse Not open.Visible Then Continue For
                                                seen.Add(open.Text & ": " & String.Join(" ", AllControls(open).Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBoxBase).Select(Function(c) c.Text)))
                                                Dim buttons = AllControls(open).OfType(Of Button)().Where(Function(b) b.Visible).ToList()
                                                Dim pick = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = buttonText)
                                                If pick Is Nothing Then pick = buttons.FirstOrDefault()
-                                               If pick IsNot Nothing Then pick.PerformClick() Else open.Close()
+                                               If pick IsNot Nothing Then open.BeginInvoke(New Action(AddressOf pick.PerformClick)) Else open.Close() ' after this tick, so a dialog it opens is answered too
+                                               Exit For
                                            Next
                                        End Sub
                 timer.Start()
