@@ -107,4 +107,41 @@ Public Class BuildAudiobookTests
         Assert.Equal(grid, Run(Function(f) f.ChaptersGridView.Rows.Cast(Of DataGridViewRow).Select(Function(r) Seconds(r.Cells(1).Value) & "|" & CStr(r.Cells(2).Value)).ToList()))
     End Sub
 
+    <Fact>
+    Public Sub BuildOntoAnInputAsksForiTunesAndRefusesALockedOutput()
+        Dim first = MakeAudio("onto.m4b", 3)
+        Dim second = MakeAudio("onto-2.m4a", 2)
+        Dim library = Function() New iTunesLib.iTunesApp().LibraryPlaylist.Tracks.Count
+        Dim added = library()
+        Run(Sub(f)
+                ChapterAndVerse.My.Settings.TrackLastUsedOutputDirectory = False
+                ChapterAndVerse.My.Settings.InitialOutputDirectory = IO.Path.GetDirectoryName(first)
+                ChapterAndVerse.My.Settings.AddToiTunes = "Ask"
+                f.InputFilesGridView.Rows.Clear()
+                f.ChaptersGridView.Rows.Clear()
+            End Sub)
+        Answering("OK", Sub() CallMember("AddFiles", New Object() {New String() {first, second}}))
+        Run(Sub(f) f.NameTextBox.Text = "onto")
+        ' Onto the first input (answering the overwrite question too), then No to iTunes.
+        Dim dialogs = Answering("Save|OK|No", Sub() Run(Sub(f) f.SaveAudiobookButton.PerformClick()))
+        Assert.Contains(dialogs, Function(d) d.StartsWith("Add to iTunes?: Do you want to add the"))
+        Assert.Equal(added, library())
+        Assert.Contains("duration=5.0", Probe(first))
+        Assert.Equal(2, Run(Function(f) f.ChaptersGridView.RowCount))
+        ' Yes adds it.
+        Answering("Save|OK|Yes", Sub() Run(Sub(f) f.SaveAudiobookButton.PerformClick()))
+        Assert.Equal(added + 1, library())
+        ' A locked output is refused with the code's message and left as it was.
+        Dim locked = IO.Path.ChangeExtension(second, ".m4b")
+        IO.File.Copy(second, locked, True)
+        Run(Sub(f) f.NameTextBox.Text = "onto-2")
+        Dim before = IO.File.ReadAllBytes(locked)
+        Using lock As New IO.FileStream(locked, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            dialogs = Answering("Save|OK", Sub() Run(Sub(f) f.SaveAudiobookButton.PerformClick()))
+        End Using
+        Assert.Contains(dialogs, Function(d) d.StartsWith("Save Audiobook Error: Unable to overwrite the existing output file."))
+        Assert.Equal(before, IO.File.ReadAllBytes(locked))
+        Assert.Equal("Ready", Run(Function(f) f.StatusBarLabel.Text))
+    End Sub
+
 End Class

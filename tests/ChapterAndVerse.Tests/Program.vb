@@ -59,7 +59,8 @@ Friend Module Program
 
     ''' <summary>
     ''' Answers every dialog that opens over the program while the action runs by pressing the
-    ''' button whose text is given (the first button when none matches); returns the texts shown.
+    ''' button whose text is given (one of several texts given as "Save|No"; the first button when none
+    ''' matches); returns the texts shown.
     ''' </summary>
     Public Function Answering(ByVal buttonText As String, ByVal action As Action) As List(Of String)
         Dim seen As New List(Of String)
@@ -71,7 +72,7 @@ Friend Module Program
                                                If open Is f OrElse Not open.Modal OrElse Not open.Visible Then Continue For
                                                seen.Add(open.Text & ": " & String.Join(" ", AllControls(open).Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBoxBase).Select(Function(c) c.Text)))
                                                Dim buttons = AllControls(open).OfType(Of Button)().Where(Function(b) b.Visible).ToList()
-                                               Dim pick = buttons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = buttonText)
+                                               Dim pick = buttons.FirstOrDefault(Function(b) buttonText.Split("|"c).Contains(b.Text.Replace("&", "")))
                                                If pick Is Nothing Then pick = buttons.FirstOrDefault()
                                                If pick IsNot Nothing Then open.BeginInvoke(New Action(AddressOf pick.PerformClick)) Else open.Close() ' after this tick, so a dialog it opens is answered too
                                                Exit For
