@@ -285,7 +285,8 @@ static uint32_t tkhdid(uint8_t *trak)
 
 /* After muxing (moov last in the file, so it may grow): names chapter image sample entries 'jpeg'
  * as QuickTime expects and lists them in the audio track's chapter reference, writes the tool
- * tag that was set (the muxer puts its own name there), puts the average bit rate that was set in
+ * tag that was set (the muxer puts its own name there), gives the chapter track the timescale it was
+ * created with, puts the average bit rate that was set in
  * the audio track's esds (the muxer writes the one it measures), and adds the Encoding Params tag. */
 static int fixup(File *f, const char *tmp)
 {
@@ -313,6 +314,29 @@ static int fixup(File *f, const char *tmp)
         if (!hd || memcmp(hd + 16, "soun", 4) || !ch) continue;
         int64_t chain[] = { 0, t - m, boxpath(t, "tref") - m, ch - m };
         m = splice(m, &mv.size, chain, 4, ch + rd32(ch) - m, 0, ids, nid);
+        break;
+    }
+    for (uint8_t *t = m + 8; f->nch && (t = child(t, m + mv.size, "trak")); t += rd32(t)) {
+        /* the muxer writes the chapter text track in the movie timescale: put it in the one the
+         * chapters were set in, rescaling the sample times (one stts entry per chapter) */
+        uint8_t *md = boxpath(t, "mdia/mdhd"), *sd = boxpath(t, "mdia/minf/stbl/stsd"), *st = boxpath(t, "mdia/minf/stbl/stts");
+        if (!md || !sd || !st || rd32(sd) < 24 || memcmp(sd + 20, "text", 4)) continue;
+        uint32_t from = md[8] == 1 ? rd32(md + 28) : rd32(md + 20), n = 0;
+        if (!from || from == f->chts) break;
+        for (uint32_t k = 0; k < rd32(st + 12); k++) n += rd32(st + 16 + 8 * k);
+        uint8_t *b = calloc(1, 16 + 8 * (size_t)n);
+        wr32(b, 16 + 8 * n); memcpy(b + 4, "stts", 4); wr32(b + 12, n);
+        int64_t cum = 0, prev = 0; uint32_t i = 0;
+        for (uint32_t k = 0; k < rd32(st + 12); k++)
+            for (uint32_t j = 0; j < rd32(st + 16 + 8 * k) && i < n; j++, i++) {
+                int64_t now = av_rescale(cum += rd32(st + 20 + 8 * k), f->chts, from);
+                wr32(b + 16 + 8 * i, 1); wr32(b + 20 + 8 * i, (uint32_t)(now - prev)); prev = now;
+            }
+        if (md[8] == 1) { wr32(md + 28, f->chts); wr64(md + 32, av_rescale(rd64(md + 32), f->chts, from)); }
+        else { wr32(md + 20, f->chts); wr32(md + 24, (uint32_t)av_rescale(rd32(md + 24), f->chts, from)); }
+        int64_t chain[] = { 0, t - m, boxpath(t, "mdia") - m, boxpath(t, "mdia/minf") - m, boxpath(t, "mdia/minf/stbl") - m };
+        m = splice(m, &mv.size, chain, 5, st - m, rd32(st), b, 16 + 8 * (int64_t)n);
+        free(b);
         break;
     }
     Track *au = NULL; /* the average bit rate set on the audio track goes in its esds */

@@ -71,7 +71,7 @@ Public Class BuildAudiobookTests
                     f.ChaptersGridView.EndEdit()
                 Next
                 f.NameTextBox.Text = "My Book" : f.ArtistTextBox.Text = "An Artist" : f.AlbumTextBox.Text = "An Album"
-                f.ComposerTextBox.Text = "A Composer" : f.CommentsTextBox.Text = "Some comments" : f.AlbumArtistTextBox.Text = "Album Artist"
+                f.ComposerTextBox.Text = "A Composer" : f.CommentsTextBox.Text = "Some comments – ünïcödé" : f.AlbumArtistTextBox.Text = "Album Artist"
                 f.GroupingTextBox.Text = "A Group" : f.CopyrightTextBox.Text = "(c) 2026" : f.GenreComboBox.Text = ""
                 f.YearTextBox.Text = "2026" : f.TrackNTextBox.Text = "2" : f.TrackMTextBox.Text = "5" : f.DiscNTextBox.Text = "1" : f.DiscMTextBox.Text = "3"
                 f.LoadArtwork(cover)
@@ -84,7 +84,8 @@ Public Class BuildAudiobookTests
         Assert.StartsWith("Choose Output File And Location", dialogs(0))
         Dim report = Probe(book)
         Assert.Equal(grid, Chapters(report))
-        For Each tag In {"title=My Book", "artist=An Artist", "album=An Album", "composer=A Composer", "comment=Some comments", "album_artist=Album Artist",
+        Assert.Contains("[CHAPTER]" & vbLf & "id=0" & vbLf & "time_base=1/44100" & vbLf, report)
+        For Each tag In {"title=My Book", "artist=An Artist", "album=An Album", "composer=A Composer", "comment=Some comments – ünïcödé", "album_artist=Album Artist",
                          "grouping=A Group", "copyright=(c) 2026", "genre=Audiobook", "date=2026", "track=2/5", "disc=1/3", "media_type=2", "encoder=Chapter and Verse V 1.5"}
             Assert.Contains("TAG:" & tag & vbLf, report)
         Next
@@ -100,7 +101,9 @@ Public Class BuildAudiobookTests
         Finally
             Run(Sub(f) ChapterAndVerse.My.Settings("UseAudioTimescaleForChapters") = True)
         End Try
-        Assert.Equal(grid, Chapters(Probe(book)))
+        report = Probe(book)
+        Assert.Equal(grid, Chapters(report))
+        Assert.Contains("[CHAPTER]" & vbLf & "id=0" & vbLf & "time_base=1/1000" & vbLf, report)
         ' The book as an input shows its chapters again.
         Run(Sub(f) f.InputFilesGridView.Rows.Clear())
         Answering("OK", Sub() CallMember("AddFiles", New Object() {New String() {book}}))
