@@ -130,7 +130,7 @@ Public Class BuildAudiobookTests
         Assert.Contains(dialogs, Function(d) d.StartsWith("Add to iTunes?: Do you want to add the"))
         Assert.Equal(added, library())
         Assert.Contains("duration=5.0", Probe(first))
-        Assert.Equal(2, Run(Function(f) f.ChaptersGridView.RowCount))
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Duration / f.AxQTControl2.Movie.TimeScale), 7.0, 7.2) ' the virtual book rebuilt
         ' Yes adds it.
         Answering("Save|OK|Yes", Sub() Run(Sub(f) f.SaveAudiobookButton.PerformClick()))
         Assert.Equal(added + 1, library())
