@@ -285,9 +285,9 @@ static uint32_t tkhdid(uint8_t *trak)
 
 /* After muxing (moov last in the file, so it may grow): names chapter image sample entries 'jpeg'
  * as QuickTime expects and lists them in the audio track's chapter reference, writes the tool
- * tag that was set (the muxer puts its own name there), gives the chapter track the timescale it was
- * created with, puts the average bit rate that was set in
- * the audio track's esds (the muxer writes the one it measures), and adds the Encoding Params tag. */
+ * tag that was set (the muxer puts its own name there), gives the chapter track the timescale it
+ * was created with and the audio track's esds the average bit rate that was set (the muxer uses the
+ * movie timescale and the bit rate it measures), and adds the Encoding Params tag. */
 static int fixup(File *f, const char *tmp)
 {
     FILE *fp = fopen(tmp, "r+b"); TopBox mv;
