@@ -559,8 +559,9 @@ Public Class libmp4v2
                             ' numSamples the full 100 × ProgressFactor has been added.
                             Dim incrementValue As Integer = Convert.ToInt32(MinimumProgress + Math.Round(CDec(100 * ProgressFactor * (CDbl(i) / numSamples))))
                             ' Capping at 100 keeps Value within the bar's range even when
-                            ' MinimumProgress plus the full share passes 100.
-                            MyProgressBar.Value = Math.Min(incrementValue, 100) 'prevent a crash when copying an audio file from the sources folder
+                            ' MinimumProgress plus the full share passes 100. The bar is set only
+                            ' when the value moves, since each set repaints it.
+                            If MyProgressBar.Value <> Math.Min(incrementValue, 100) Then MyProgressBar.Value = Math.Min(incrementValue, 100) 'prevent a crash when copying an audio file from the sources folder
                             Application.DoEvents()
                         Next
 
