@@ -36,6 +36,13 @@ static File *H[MAXH];
 static File *Parked[16];
 
 __attribute__((constructor)) static void quiet(void) { av_log_set_level(AV_LOG_ERROR); }
+/* The program hands Windows paths ('\\' separators), as the real DLL takes them: use '/' here. */
+static const char *unixpath(const char *p, char *buf)
+{
+    snprintf(buf, 4096, "%s", p ? p : "");
+    for (char *c = buf; *c; c++) if (*c == '\\') *c = '/';
+    return buf;
+}
 static File *get(int h) { return (h > 0 && h < MAXH) ? H[h] : NULL; }
 static Track *trk(File *f, uint32_t id)
 {
@@ -443,11 +450,13 @@ static int commit(File *f)
 /* ---- opening and closing ---- */
 int MP4Read(const char *filename, uint32_t verbosity)
 {
+    char b[4096]; filename = unixpath(filename, b);
     File *f = load(filename);
     return f ? newhandle(f) : 0;
 }
 int MP4Modify(const char *filename, uint32_t verbosity, uint32_t flags)
 {
+    char b[4096]; filename = unixpath(filename, b);
     File *f = NULL;
     for (int i = 0; i < 16; i++) /* a file created here whose tracks have no samples yet */
         if (Parked[i] && !strcmp(Parked[i]->path, filename)) { f = Parked[i]; Parked[i] = NULL; break; }
@@ -459,6 +468,7 @@ int MP4Modify(const char *filename, uint32_t verbosity, uint32_t flags)
 int MP4CreateEx(const char *filename, uint32_t verbosity, uint32_t flags, int add_ftyp, int add_iods,
                 const char *majorBrand, uint32_t minorVersion, const char **compatibleBrands, uint32_t count)
 {
+    char b[4096]; filename = unixpath(filename, b);
     File *f = calloc(1, sizeof *f);
     f->path = strdup(filename); f->writable = f->dirty = 1; f->mvts = 1000; f->chts = 1000;
     snprintf(f->brand, 5, "%-4s", majorBrand && *majorBrand ? majorBrand : "M4A");
@@ -487,6 +497,7 @@ void MP4BasicClose(int h) { closeh(h); }
 /* Moves the moov box in front of the media data (offsets in stco/co64 shifted accordingly). */
 int MP4Optimize(const char *existing, const char *newname, uint32_t verbosity)
 {
+    char b1[4096], b2[4096]; existing = unixpath(existing, b1); newname = unixpath(newname, b2);
     FILE *in = fopen(existing, "rb");
     if (!in) return 0;
     TopBox tb[64]; int n = topboxes(in, tb, 64), mi = -1, di = -1;
@@ -658,6 +669,7 @@ int MP4WriteSample(int h, uint32_t id, const uint8_t *bytes, uint32_t n, int64_t
 }
 void ExtractTrack(int h, uint32_t id, int samplemode, uint32_t sampleId, const char *dst)
 {
+    char b[4096]; if (dst) dst = unixpath(dst, b);
     File *f = get(h); Track *t = trk(f, id);
     if (!t || !dst || sampleId < 1 || sampleId > (uint32_t)t->n) return;
     Sample *s = &t->s[sampleId - 1];
@@ -674,6 +686,7 @@ void ExtractTrack(int h, uint32_t id, int samplemode, uint32_t sampleId, const c
 }
 char *MP4FileInfo(const char *filename, uint32_t trackid)
 {
+    char b[4096]; filename = unixpath(filename, b);
     File *f = load(filename);
     if (!f) return NULL;
     size_t cap = 256 + 160 * f->ntr; char *s = malloc(cap); size_t n = 0;
