@@ -1,0 +1,257 @@
+Imports System.Reflection
+Imports Xunit
+
+''' <summary>The main window's jobs on input files, chapters and the player, run as a user runs them.</summary>
+<Collection("MainForm")>
+Public Class InputFilesAndChaptersTests
+
+    ''' <summary>Starts a new project with the given files added (each made with ffmpeg).</summary>
+    Private Shared Sub Start(ByVal ParamArray files() As String)
+        Run(Sub(f)
+                f.ExtractFromFilesCheckBox.Checked = False
+                f.IndependentRadioButton.Checked = True
+                f.InputFilePrefixComboBox.Text = "Chapter"
+                f.AscendingRadioButton.Checked = True
+            End Sub)
+        CallMember("ClearAll")
+        If files.Length > 0 Then Answering("OK", Sub() CallMember("AddFiles", New Object() {files}))
+    End Sub
+
+    Private Shared Function Column(ByVal grid As Func(Of ChapterAndVerse.MainForm, DataGridView), ByVal index As Integer) As List(Of String)
+        Return Run(Function(f) grid(f).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(index).Value)).ToList())
+    End Function
+
+    Private Shared Function Chapters() As List(Of String)
+        Return Run(Function(f) f.ChaptersGridView.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value) & " " & CStr(r.Cells(2).Value)).ToList())
+    End Function
+
+    Private Shared Function Field(ByVal name As String) As Object
+        Return Run(Function(f) f.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(f))
+    End Function
+
+    ''' <summary>Selects the chapters tab, whose buttons act only while it shows.</summary>
+    Private Shared Sub OnChapters()
+        Run(Sub(f) f.TabControlEX1.SelectedIndex = 1)
+    End Sub
+
+    <Fact>
+    Public Sub AddFilesSortsListsLengthsAndMakesOneChapterPerFile()
+        Dim b = MakeAudio("b.m4a", 7), a = MakeAudio("a.m4a", 4)
+        Start(b, a)
+        Assert.Equal({"a.m4a", "b.m4a"}, Column(Function(f) f.InputFilesGridView, 1).Select(AddressOf IO.Path.GetFileName))
+        Assert.Equal({"4000", "7000"}, Column(Function(f) f.InputFilesGridView, 2))
+        Assert.Equal({"00:00:00.000 Chapter 1", "00:00:04.000 Chapter 2"}, Chapters())
+        Assert.Equal("00:00:11", Run(Function(f) f.TotalTimeLabel.Text))
+        Assert.Equal(11000, Run(Function(f) f.AxQTControl2.Movie.Duration))
+    End Sub
+
+    <Fact>
+    Public Sub DroppedFolderIsAddedInDescendingOrderAfterTheDropTimer()
+        IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "cv-tests", "drop"))
+        Dim a = MakeAudio("drop/a.m4a", 2), b = MakeAudio("drop/b.m4a", 3)
+        Start()
+        Run(Sub(f) f.DescendingRadioButton.Checked = True)
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {IO.Path.GetDirectoryName(a)})
+        CallMember("InputFilesGridView_DragDrop", Nothing, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Threading.Thread.Sleep(1500)
+        Assert.Equal({b, a}, Column(Function(f) f.InputFilesGridView, 1))
+    End Sub
+
+    <Fact>
+    Public Sub WavIsConvertedListedInTheSummaryAndAddedAsM4a()
+        Dim wav = MakeAudio("conv.wav", 3, "")
+        IO.File.Delete(IO.Path.ChangeExtension(wav, ".m4a"))
+        Start()
+        Dim shown = Answering("Yes - Convert", Sub() CallMember("AddFiles", New Object() {New String() {wav}}))
+        ' A first run of the iTunes stand-in writes its preferences only then: the program asks to add again.
+        If shown.Any(Function(s) s.StartsWith("Settings Update Error")) Then Answering("Yes - Convert", Sub() CallMember("AddFiles", New Object() {New String() {wav}}))
+        Assert.StartsWith("Audio Encoding Error Summary", shown(0))
+        Assert.Equal("conv.wav", Run(Function(f) CStr(ChapterAndVerse.My.MyProject.Forms.SummaryForm.MyDataGridView1.Rows(0).Cells(1).Value)))
+        Dim added = Column(Function(f) f.InputFilesGridView, 1).Single()
+        Assert.Equal("conv.m4a", IO.Path.GetFileName(added.Replace("\", "/")))
+        Assert.Equal("3000", Column(Function(f) f.InputFilesGridView, 2).Single())
+    End Sub
+
+    <Fact>
+    Public Sub LongBookShowsTheSizeWarning()
+        Dim a = MakeAudio("long.m4a", 2)
+        Dim old = ChapterAndVerse.My.Settings.MaxSamplesWarningLength
+        ChapterAndVerse.My.Settings("MaxSamplesWarningLength") = 1000
+        Try
+            Start()
+            Dim shown = Answering("OK", Sub() CallMember("AddFiles", New Object() {New String() {a}}))
+            Assert.Contains(shown, Function(s) s.StartsWith("Audio Duration Warning"))
+        Finally
+            ChapterAndVerse.My.Settings("MaxSamplesWarningLength") = old
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFileRebuildsChaptersAndNewProjectAsksToSave()
+        Start(MakeAudio("a.m4a", 4), MakeAudio("b.m4a", 7))
+        Run(Sub(f)
+                f.InputFilesGridView.ClearSelection()
+                f.InputFilesGridView.Rows(0).Selected = True
+                f.DeleteButton.PerformClick()
+            End Sub)
+        Assert.Equal({"7000"}, Column(Function(f) f.InputFilesGridView, 2))
+        Assert.Equal("00:00:07", Run(Function(f) f.TotalTimeLabel.Text))
+        Dim shown = Answering("No", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick()))
+        Assert.Single(shown)
+        Assert.Equal(0, Run(Function(f) f.InputFilesGridView.RowCount + f.ChaptersGridView.RowCount))
+    End Sub
+
+    <Fact>
+    Public Sub MoveDownWithAutoBuildRebuildsChaptersAfterThePause()
+        Start(MakeAudio("a.m4a", 4), MakeAudio("b.m4a", 7))
+        Run(Sub(f)
+                f.InputFilePrefixComboBox.Text = "<Filename>"
+                f.InputFilesGridView.ClearSelection()
+                f.InputFilesGridView.Rows(0).Selected = True
+                f.DownButton.PerformClick()
+            End Sub)
+        Threading.Thread.Sleep(2500)
+        Assert.Equal({"00:00:00.000 b", "00:00:07.000 a"}, Chapters())
+        Assert.Equal(11000, Run(Function(f) f.AxQTControl2.Movie.Duration))
+    End Sub
+
+    <Fact>
+    Public Sub ChaptersAreNamedByPrefixAndNumbering()
+        Start(MakeAudio("a.m4a", 4, "-metadata title=Alpha -c:a aac"), MakeAudio("b.m4a", 7, "-metadata title=Beta -c:a aac"))
+        Run(Sub(f) f.InputFilePrefixComboBox.SelectedItem = "<Metadata Title #>")
+        Assert.Equal("00:00:00.000 Alpha 1", Chapters()(0))
+        Run(Sub(f) f.IntervalNumericUpDown.Value = 0.1D)
+        OnChapters()
+        Run(Sub(f) f.AddChapAtIntervalsButton.PerformClick())
+        Run(Sub(f) f.OutlineRadioButton.Checked = True)
+        Assert.Equal({"00:00:00.000 Alpha 1", "00:00:04.000 Beta 2", "00:00:06.000 Interval 2.1"}, Chapters())
+    End Sub
+
+    <Fact>
+    Public Sub ChaptersEmbeddedInFilesAreExtracted()
+        Dim meta = IO.Path.Combine(IO.Path.GetTempPath(), "cv-tests", "chapters.txt")
+        IO.File.WriteAllText(meta, ";FFMETADATA1" & vbLf & "[CHAPTER]" & vbLf & "TIMEBASE=1/1000" & vbLf & "START=0" & vbLf & "END=3000" & vbLf & "title=One" & vbLf & "[CHAPTER]" & vbLf & "TIMEBASE=1/1000" & vbLf & "START=3000" & vbLf & "END=5000" & vbLf & "title=Two" & vbLf)
+        Dim book = MakeAudio("z.m4b", 5, "-f ffmetadata -i """ & meta & """ -map 0 -map_chapters 1 -c:a aac")
+        Start(MakeAudio("a.m4a", 4), book)
+        Run(Sub(f) f.ExtractFromFilesCheckBox.Checked = True)
+        Assert.Equal({"00:00:00.000 Chapter 1", "00:00:04.000 One", "00:00:07.000 Two"}, Chapters())
+    End Sub
+
+    <Fact>
+    Public Sub EditedStartTimeIsRelativeToTheRowAboveAndChecked()
+        Start(MakeAudio("a.m4a", 20))
+        OnChapters()
+        Run(Sub(f) f.AddChapButton.PerformClick())
+        Run(Sub(f)
+                f.ChaptersGridView.CurrentCell = f.ChaptersGridView.Rows(1).Cells(1)
+                f.ChaptersGridView.BeginEdit(True)
+                f.ChaptersGridView.EditingControl.Text = "+00:00:05"
+                f.ChaptersGridView.EndEdit()
+            End Sub)
+        Assert.Equal("00:00:05.000", Column(Function(f) f.ChaptersGridView, 1)(1))
+        Run(Sub(f)
+                f.ChaptersGridView.BeginEdit(True)
+                f.ChaptersGridView.EditingControl.Text = "00:01:00.000"
+                f.ChaptersGridView.EndEdit()
+            End Sub)
+        Assert.Equal("Start Time must be less than length of audiobook.", Run(Function(f) f.ChaptersGridView.Rows(1).Cells(1).ErrorText))
+    End Sub
+
+    <Fact>
+    Public Sub ChapterPropertiesSetPrefixAndNumbering()
+        Start(MakeAudio("a.m4a", 4), MakeAudio("b.m4a", 7))
+        OnChapters()
+        Run(Sub(f)
+                Dim dialog = ChapterAndVerse.My.MyProject.Forms.ChapterProperties
+                Dim timer As New Timer With {.Interval = 200}
+                AddHandler timer.Tick, Sub()
+                                           If Not dialog.Visible Then Return
+                                           timer.Dispose()
+                                           dialog.UseCustomRadioButton.Checked = True
+                                           dialog.CustomChapterPrefixComboBox.Text = "Part"
+                                           dialog.StartNewListRadioButton.Checked = True
+                                           dialog.ChapterNumberingValueNumericUpDown.Value = 5
+                                           dialog.OkButton.PerformClick()
+                                       End Sub
+                timer.Start()
+                f.ChaptersGridView.CurrentCell = f.ChaptersGridView.Rows(1).Cells(1)
+                f.SetChapterPropertiesToolStripMenuItem.PerformClick()
+            End Sub)
+        Assert.Equal({"00:00:00.000 Chapter 1", "00:00:04.000 Part 5"}, Chapters())
+    End Sub
+
+    <Fact>
+    Public Sub ChaptersAddedAndMovedToNowWhilePlaying()
+        Start(MakeAudio("a.m4a", 20))
+        Run(Sub(f) f.AxQTControl2.Movie.Time = 5000)
+        Run(Sub(f) f.AddNowButton.PerformClick())
+        Assert.Equal({"00:00:00.000 Start", "00:00:05.000 Time (00:00:05.000)"}, Chapters())
+        ChapterAndVerse.My.Settings.AdjustForOvershoot = True
+        ChapterAndVerse.My.Settings.OvershootAdjustment = 500
+        Run(Sub(f) f.AxQTControl2.Movie.Time = 6000)
+        Run(Sub(f) f.MoveChapterToNowButton.PerformClick())
+        Assert.Equal("00:00:05.500", Column(Function(f) f.ChaptersGridView, 1)(1))
+    End Sub
+
+    <Fact>
+    Public Sub ChaptersExportedToCsvImportBack()
+        Start(MakeAudio("a.m4a", 20))
+        Dim csv = IO.Path.Combine(IO.Path.GetTempPath(), "cv-tests", "chapters.csv")
+        Run(Sub(f) f.IntervalNumericUpDown.Value = 0.1D)
+        OnChapters()
+        Run(Sub(f) f.AddChapAtIntervalsButton.PerformClick())
+        Dim before = Chapters()
+        CallMember("WriteCSVFileToChaptersGridView", csv)
+        Run(Sub(f) f.ClearChapButton.PerformClick())
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {csv})
+        CallMember("ChaptersGridView_DragDrop", Run(Function(f) f.ChaptersGridView), New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal(before, Chapters())
+    End Sub
+
+    <Fact>
+    Public Sub ChapterImageIsAddedAsThumbnailAndRemoved()
+        Dim jpg = IO.Path.Combine(IO.Path.GetTempPath(), "cv-tests", "image.jpg")
+        Process.Start(New ProcessStartInfo("ffmpeg", "-loglevel error -y -f lavfi -i color=red:s=64x48 -frames:v 1 """ & jpg & """") With {.UseShellExecute = False}).WaitForExit()
+        Start(MakeAudio("a.m4a", 4), MakeAudio("b.m4a", 7))
+        CallMember("AddChapterImage", 1, jpg)
+        Assert.IsAssignableFrom(Of Image)(Run(Function(f) f.ChaptersGridView.Rows(1).Cells(7).Value))
+        Assert.Equal(jpg, Column(Function(f) f.ChaptersGridView, 8)(1))
+        OnChapters()
+        Run(Sub(f) f.ClearAllChapterImagesButton.PerformClick())
+        Assert.Equal({"", ""}, Column(Function(f) f.ChaptersGridView, 8))
+    End Sub
+
+    <Fact>
+    Public Sub PlayerPlaysAndJumpsBetweenChapters()
+        Start(MakeAudio("a.m4a", 4), MakeAudio("b.m4a", 7))
+        Run(Sub(f) f.PlayerPlayPauseControlsButton.PerformClick())
+        Threading.Thread.Sleep(1500)
+        Assert.NotEqual("00:00:00", Run(Function(f) f.TimeLabel.Text))
+        Assert.True(Run(Function(f) f.PlayerTrackBar.Value) > 0)
+        Run(Sub(f) f.NextChapButton.PerformClick())
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Time), 4000, 4500)
+        Run(Sub(f) f.PrevChapButton.PerformClick())
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Time), 0, 500)
+        CallMember("ChaptersGridView_RowHeaderMouseDoubleClick", Nothing, New DataGridViewCellMouseEventArgs(-1, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Time), 4000, 4500)
+        Run(Sub(f) f.PlayerPlayPauseControlsButton.PerformClick())
+        Assert.Equal(0.0F, Run(Function(f) f.AxQTControl2.Movie.Rate))
+    End Sub
+
+    <Fact>
+    Public Sub HiddenMenuKeysDriveThePlayer()
+        Start(MakeAudio("a.m4a", 4), MakeAudio("b.m4a", 7))
+        Dim press = Function(keys As Keys) Run(Function(f) CBool(f.GetType().GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {Message.Create(f.Handle, &H100, IntPtr.Zero, IntPtr.Zero), keys})))
+        Assert.True(press(Keys.Control Or Keys.P))
+        Assert.Equal(1.0F, Run(Function(f) f.AxQTControl2.Movie.Rate))
+        press(Keys.Control Or Keys.Right)
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Time), 4000, 4500)
+        press(Keys.Control Or Keys.Left)
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Time), 0, 500)
+        press(Keys.Alt Or Keys.Right)
+        Assert.InRange(Run(Function(f) f.AxQTControl2.Movie.Time), 1000, 10000)
+        press(Keys.Control Or Keys.P)
+        Assert.Equal(0.0F, Run(Function(f) f.AxQTControl2.Movie.Rate))
+    End Sub
+
+End Class
