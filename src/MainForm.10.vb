@@ -280,10 +280,10 @@ Partial Public Class MainForm
                         End If
 
                         If saveImages = True Then
-                            ' Trailing backslashes are trimmed before one is added so a drive root
-                            ' gives no doubled separator; a movie named Book.m4b yields names like
-                            ' Book_Chapter_Image_3.jpg.
-                            imageFile = outputPath.TrimEnd("\"c) & "\" & Path.GetFileNameWithoutExtension(moviePath)
+                            ' Path.Combine gives no doubled separator at a drive root (and a path the
+                            ' image loader can open under Mono); a movie named Book.m4b yields names
+                            ' like Book_Chapter_Image_3.jpg.
+                            imageFile = Path.Combine(outputPath, Path.GetFileNameWithoutExtension(moviePath))
                         Else
                             ' GetTempFileName creates an empty .tmp file; it is deleted and its
                             ' four-character ".tmp" extension cut off, so "tmp1234.tmp" becomes
