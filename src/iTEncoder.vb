@@ -583,7 +583,7 @@ Public Class iTEncoder
                                     ' separator, so a non-empty value must end with a
                                     ' backslash.
                                     If OutputDir = "" Then
-                                        OutputFilename = Path.Combine(InputDir, InputFileName & My.Computer.FileSystem.GetFileInfo(CopyFile).Extension)
+                                        OutputFilename = InputDir.TrimEnd("\"c) & "\" & InputFileName & My.Computer.FileSystem.GetFileInfo(CopyFile).Extension
                                     Else
                                         OutputFilename = OutputDir & InputFileName & My.Computer.FileSystem.GetFileInfo(CopyFile).Extension
                                     End If
