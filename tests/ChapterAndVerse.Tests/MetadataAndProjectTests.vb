@@ -159,7 +159,7 @@ Public Class MetadataAndProjectTests
         For attempt = 1 To 2
             If Run(Function(f) f.InputFilesGridView.RowCount) = 0 Then Answering("Yes - Convert", Sub() CallMember("AddFiles", New Object() {New String() {song}}))
         Next
-        Assert.Equal(converted, Run(Function(f) CStr(f.InputFilesGridView.Rows(0).Cells(1).Value)))
+        Assert.Equal(converted, Run(Function(f) CStr(f.InputFilesGridView.Rows(0).Cells(1).Value).Replace("\"c, "/"c)))
         Dim probe = Process.Start(New ProcessStartInfo("ffprobe", "-v error -show_entries stream=channels,bit_rate -of csv=p=0 """ & converted & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim facts = probe.StandardOutput.ReadToEnd().Trim().Split(","c)
         Assert.Equal("2", facts(0))
