@@ -684,10 +684,21 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
+    ''' A double-click on a row header is handed to ChaptersGridView_RowHeaderMouseDoubleClick. Mono
+    ''' never raises RowHeaderMouseDoubleClick; both .NET and Mono raise MouseDoubleClick there.
+    ''' </summary>
+    Private Sub ChaptersGridView_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ChaptersGridView.MouseDoubleClick
+        Dim Hit As DataGridView.HitTestInfo = ChaptersGridView.HitTest(e.X, e.Y)
+        If Hit.Type = DataGridViewHitTestType.RowHeader Then
+            ChaptersGridView_RowHeaderMouseDoubleClick(sender, New DataGridViewCellMouseEventArgs(-1, Hit.RowIndex, e.X, e.Y, e))
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Double-clicking a row header jumps playback to that chapter and resumes play. The jump is
     ''' skipped while any chapter cell has error text or no movie is loaded.
     ''' </summary>
-    Private Sub ChaptersGridView_RowHeaderMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles ChaptersGridView.RowHeaderMouseDoubleClick
+    Private Sub ChaptersGridView_RowHeaderMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
 
         If AutoBuildInProcess = True Then
             Exit Sub

@@ -103,9 +103,7 @@ Partial Public Class MainForm
 	End Sub
 
 	''' <summary>
-	''' A right-click on a data row selects that row and opens the context menu at the cursor. A
-	''' left-click on the header of column 1 re-sorts the list by file name, cycling from None to
-	''' Ascending, Ascending to Descending, and Descending back to Ascending.
+	''' A right-click on a data row selects that row and opens the context menu at the cursor.
 	''' </summary>
 	Private Sub InputFilesGridView_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles InputFilesGridView.CellMouseClick
 
@@ -123,6 +121,18 @@ Partial Public Class MainForm
 				Dim pos As Point = InputFilesGridView.PointToClient(Cursor.Position)
 				Me.InputFilesContextMenuStrip.Show(InputFilesGridView, pos)
 			End If
+		End If
+	End Sub
+
+	''' <summary>
+	''' A left-click on the header of column 1 re-sorts the list by file name, cycling from None to
+	''' Ascending, Ascending to Descending, and Descending back to Ascending. Both .NET and Mono raise
+	''' this event for a header click (Mono raises no CellMouseClick there).
+	''' </summary>
+	Private Sub InputFilesGridView_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles InputFilesGridView.ColumnHeaderMouseClick
+
+		If AutoBuildInProcess = True Then
+			Exit Sub
 		End If
 
 		If e.Button = Windows.Forms.MouseButtons.Left Then

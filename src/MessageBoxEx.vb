@@ -153,8 +153,9 @@ Public Class MessageBoxEx
         NoButton.Dispose()
 
         ' Column 0 goes back to 100 percent so that a single OK_Button is centred across the whole
-        ' panel.
+        ' panel. The style added for column 1 goes too, so styles do not pile up from call to call.
         MyTableLayoutPanel.ColumnCount = 1
+        MyTableLayoutPanel.ColumnStyles.RemoveAt(1)
         MyTableLayoutPanel.ColumnStyles(0).SizeType = SizeType.Percent
         MyTableLayoutPanel.ColumnStyles(0).Width = 100
 
@@ -244,6 +245,7 @@ Public Class MessageBoxEx
         CancelButton.Dispose()
 
         MyTableLayoutPanel.ColumnCount = 1
+        MyTableLayoutPanel.ColumnStyles.RemoveAt(1)
         MyTableLayoutPanel.ColumnStyles(0).SizeType = SizeType.Percent
         MyTableLayoutPanel.ColumnStyles(0).Width = 100
 
@@ -346,6 +348,8 @@ Public Class MessageBoxEx
         CancelButton.Dispose()
 
         MyTableLayoutPanel.ColumnCount = 1
+        MyTableLayoutPanel.ColumnStyles.RemoveAt(2)
+        MyTableLayoutPanel.ColumnStyles.RemoveAt(1)
         MyTableLayoutPanel.ColumnStyles(0).SizeType = SizeType.Percent
         MyTableLayoutPanel.ColumnStyles(0).Width = 100
 

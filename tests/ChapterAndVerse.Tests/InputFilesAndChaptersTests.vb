@@ -113,7 +113,7 @@ Public Class InputFilesAndChaptersTests
         Assert.Equal({"00:00:00.000 b", "00:00:07.000 a"}, Chapters())
         Assert.Equal(11000, Run(Function(f) f.AxQTControl2.Movie.Duration))
         For Each direction In {"b", "a"} ' descending after the ascending add, then ascending
-            CallMember("InputFilesGridView_CellMouseClick", Nothing, New DataGridViewCellMouseEventArgs(1, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            CallMember("InputFilesGridView_ColumnHeaderMouseClick", Nothing, New DataGridViewCellMouseEventArgs(1, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
             Assert.Equal(direction, IO.Path.GetFileNameWithoutExtension(Files(1)(0)))
         Next
         Assert.Equal({"00:00:00.000 a", "00:00:04.000 b"}, Chapters())
@@ -231,7 +231,9 @@ Public Class InputFilesAndChaptersTests
         Assert.InRange(Time(), 4000, 4500)
         Run(Sub(f) f.PrevChapButton.PerformClick())
         Assert.InRange(Time(), 0, 500)
-        CallMember("ChaptersGridView_RowHeaderMouseDoubleClick", Nothing, New DataGridViewCellMouseEventArgs(-1, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+        OnChapters()
+        Dim rowHeader = Run(Function(f) f.ChaptersGridView.GetCellDisplayRectangle(-1, 1, False))
+        CallMember("ChaptersGridView_MouseDoubleClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, rowHeader.X + 5, rowHeader.Y + 5, 0))
         Assert.InRange(Time(), 4000, 4500)
         Run(Sub(f) f.PlayerPlayPauseControlsButton.PerformClick())
         Assert.Equal(0.0F, Run(Function(f) f.AxQTControl2.Movie.Rate))

@@ -143,6 +143,26 @@ Public Class MetadataAndProjectTests
     End Sub
 
     <Fact>
+    Public Sub RecentProjectsAreSavedForTheNextStart()
+        Dim shown = Run(Function(f)
+                            Dim before As New ChapterAndVerse.MyMRUList(New ToolStripMenuItem, 4)
+                            before.ClearList()
+                            before.Add("/tmp/one.cvp")
+                            before.Add("/tmp/two.cvp")
+                            Settings.Save()
+                            Settings.Reload() ' as the next start reads them
+                            Dim menu As New ToolStripMenuItem
+                            Dim after As New ChapterAndVerse.MyMRUList(menu, 4)
+                            Dim texts = String.Join("|", menu.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+                            after.ClearList() ' and a cleared list stays empty
+                            Settings.Save()
+                            Settings.Reload()
+                            Return texts & "|" & Settings.RecentFileList.Count
+                        End Function)
+        Assert.Equal("&1 /tmp/two.cvp|&2 /tmp/one.cvp|0", shown)
+    End Sub
+
+    <Fact>
     Public Sub ConversionThroughITunesUsesTheEncoderSettingsOfTheOptions()
         Dim song = MakeAudio("convert.mp3", 3, "-ac 1 -c:a libmp3lame")
         Dim converted = Path.ChangeExtension(song, ".m4a")

@@ -31,4 +31,20 @@ Public Class StartTests
         Assert.True(Run(Function(f) f.Visible AndAlso Not f.IsDisposed))
     End Sub
 
+    <Fact>
+    Public Sub QuestionsAskedAgainShowTheirButtonsAtTheSameSize()
+        Dim box = Run(Function(f) ChapterAndVerse.My.MyProject.Forms.MessageBoxEx)
+        Dim widths As New List(Of String)
+        Run(Sub(f) AddHandler box.OK_Button.Click, Sub() widths.Add(String.Join(" ", box.MyTableLayoutPanel.Controls.OfType(Of Button).Select(Function(b) b.Width))))
+        Dim answers As New List(Of Object)
+        Answering("Yes|Retry", Sub()
+                                   For Each kind In {"YN", "YNCancel", "RetryCancel", "YN", "YNCancel", "RetryCancel"}
+                                       answers.Add(Run(Function(f) CallByName(box, "MyMsgBox" & kind, CallType.Method, "Question?", MsgBoxStyle.Question, "Title")))
+                                   Next
+                               End Sub)
+        Assert.Equal("Yes Yes Retry Yes Yes Retry", String.Join(" ", answers))
+        Assert.Equal({2, 3, 2}, widths.Take(3).Select(Function(w) w.Split(" "c).Length))
+        Assert.Equal(widths.Take(3), widths.Skip(3))
+    End Sub
+
 End Class
