@@ -163,6 +163,23 @@ Public Class MetadataAndProjectTests
     End Sub
 
     <Fact>
+    Public Sub SettingsSavedByANewUserKeepTheirDefaults()
+        ' Mono keeps them as <company>/<assembly>_<evidence>/user.config under the local data folder.
+        Dim data = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+        For Each folder In Directory.GetDirectories(data).SelectMany(Function(d) Directory.GetDirectories(d, GetType(MetadataAndProjectTests).Assembly.GetName().Name & "_*"))
+            File.Delete(Path.Combine(folder, "user.config"))
+        Next
+        Dim shown = Run(Function(f)
+                            Settings.Reload() ' a first start: the settings at their defaults
+                            Dim read = {Settings.FileChapterNamePrefix, Settings.AddChapterNowHotKey} ' two the window reads at load
+                            Settings.Save() ' as at exit
+                            Settings.Reload()
+                            Return String.Join("|", Settings.FileChapterNamePrefix, Settings.AddToiTunes, Settings.RecentFileList.Count)
+                        End Function)
+        Assert.Equal("Chapter|Ask|1", shown)
+    End Sub
+
+    <Fact>
     Public Sub ConversionThroughITunesUsesTheEncoderSettingsOfTheOptions()
         Dim song = MakeAudio("convert.mp3", 3, "-ac 1 -c:a libmp3lame")
         Dim converted = Path.ChangeExtension(song, ".m4a")
