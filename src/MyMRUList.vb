@@ -78,9 +78,6 @@ Public Class MyMRUList
         For i As Integer = 1 To m_FileNames.Count
             My.Settings.RecentFileList.Add(m_FileNames(i).ToString)
         Next
-        ' A collection changed in place is not marked as changed everywhere (Mono saves it empty),
-        ' so the filled collection is assigned back to the setting.
-        My.Settings.RecentFileList = My.Settings.RecentFileList
     End Sub
 
     ' display the filenames in the MRU list
