@@ -177,9 +177,9 @@ Public Class AudibleMetadataProvider
         Try
             Dim MyAudibleResponse = MyWebClient.UploadValues( _
                 "http://www.audible.com/search", nvc)
-            ' ASCII decoding turns any byte above 127 into '?'. Accented characters in titles and
-            ' names therefore arrive changed, which feeds into the similarity scores later.
-            Dim AudibleResponse = System.Text.Encoding.ASCII.GetString(MyAudibleResponse)
+            ' UTF-8 decoding keeps accented characters in titles and names intact for the
+            ' similarity scores later.
+            Dim AudibleResponse = System.Text.Encoding.UTF8.GetString(MyAudibleResponse)
             Return AudibleResponse
         Catch Ex As System.Net.WebException
             Return "Exception:  " & Ex.Message
@@ -227,8 +227,8 @@ Public Class AudibleMetadataProvider
     ''' <summary>
     ''' Makes one new record per new ASIN on a results page, holding the provider, ASIN, detail URL
     ''' and image URL. It also registers the image under "Audible n" in _ImageURLs. It returns True
-    ''' if at least one record was added. Any exception ends the scan quietly, and records added
-    ''' before it are kept.
+    ''' if at least one record was added. An exception in one result item skips only that item;
+    ''' any other exception ends the scan quietly, and records added before it are kept.
     ''' </summary>
     Private Function ParseAudibleImageASIN(ByVal htmlToParse As String) As Boolean
         ' Parses out the image URL, and the book detail URL (and ASIN).  Note that
@@ -273,6 +273,7 @@ Public Class AudibleMetadataProvider
             Do While ResultCounter < ImageNodeCollection.Count And _
                     DesiredCounter <= MaxMetadataRecordReturns
 
+                Try
                 ParsedRecord = False
                 ImageNode = ImageNodeCollection(ResultCounter).SelectSingleNode( _
                     ".//div[starts-with(@class,'adbl-prod-image-sample-cont')]")
@@ -287,8 +288,8 @@ Public Class AudibleMetadataProvider
                         ' link. Pos is zero-based and Mid is one-based, so starting at Pos - 9
                         ' starts at zero-based Pos - 10. For example, with
                         ' "/pd/X/ABCDEFGHIJ/ref=a_s", Pos is 16 and Mid(…, 7, 10) gives
-                        ' "ABCDEFGHIJ". If "/ref=a" is absent, Pos is -1, Mid throws, and the
-                        ' outer Catch stops the whole scan.
+                        ' "ABCDEFGHIJ". If "/ref=a" is absent, Pos is -1, Mid throws, and only
+                        ' this result item is skipped.
                         Dim Pos As Integer = SearchResultNode.Attributes.Item("href").Value.ToString.IndexOf("/ref=a")
                         ParsedDetailBookASIN = SearchResultNode.Attributes.Item("href").Value.ToString()
                         ParsedDetailBookASIN = Mid(ParsedDetailBookASIN, Pos - 9, 10)
@@ -344,6 +345,9 @@ Public Class AudibleMetadataProvider
                         End If
                     End If
                 End If
+                Catch Ex As Exception
+
+                End Try
 
                 ' The counter advances for every result item, including those without an image, a
                 ' link or a new ASIN.
@@ -953,9 +957,9 @@ Public Class ResultsSorter
         ' Handle the sort by Relevancy
         ' Checks to see if they convert to double values, if not, possible 
         ' casting error
-        If Convert.ToDouble(x.Item("Relevancy")) > Convert.ToDouble(y.Item("Relevancy")) Then
+        If Convert.ToDouble(x.Item("Relevancy"), System.Globalization.CultureInfo.InvariantCulture) > Convert.ToDouble(y.Item("Relevancy"), System.Globalization.CultureInfo.InvariantCulture) Then
             Return -1
-        ElseIf Convert.ToDouble(x.Item("Relevancy")) = Convert.ToDouble(y.Item("Relevancy")) Then
+        ElseIf Convert.ToDouble(x.Item("Relevancy"), System.Globalization.CultureInfo.InvariantCulture) = Convert.ToDouble(y.Item("Relevancy"), System.Globalization.CultureInfo.InvariantCulture) Then
             Return 0
         Else
             Return 1
