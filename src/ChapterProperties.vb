@@ -350,23 +350,23 @@ Public Class ChapterProperties
         'If the form is not visible then move it within the visible screen area
         Dim MyScreen As Screen = Screen.FromControl(Me)
 
-        ' An edge past the working-area width is moved back. For example, with a width of 1920,
-        ' Left 1500 and Width 560, the sum is 2060, so Left becomes 1360. The zero checks below
-        ' run last, so a dialog wider than the area ends up at Left 0.
-        If Me.Left + Me.Width >= MyScreen.WorkingArea.Width Then
-            Me.Left = MyScreen.WorkingArea.Width - Me.Width
+        ' An edge past the working-area right edge is moved back. For example, with a right edge of 1920,
+        ' Left 1500 and Width 560, the sum is 2060, so Left becomes 1360. The left and top checks below
+        ' run last, so a dialog wider than the area ends up at the area's left edge.
+        If Me.Left + Me.Width >= MyScreen.WorkingArea.Right Then
+            Me.Left = MyScreen.WorkingArea.Right - Me.Width
         End If
 
-        If Me.Top + Me.Height >= MyScreen.WorkingArea.Height Then
-            Me.Top = MyScreen.WorkingArea.Height - Me.Height
+        If Me.Top + Me.Height >= MyScreen.WorkingArea.Bottom Then
+            Me.Top = MyScreen.WorkingArea.Bottom - Me.Height
         End If
 
-        If Me.Left < 0 Then
-            Me.Left = 0
+        If Me.Left < MyScreen.WorkingArea.Left Then
+            Me.Left = MyScreen.WorkingArea.Left
         End If
 
-        If Me.Top < 0 Then
-            Me.Top = 0
+        If Me.Top < MyScreen.WorkingArea.Top Then
+            Me.Top = MyScreen.WorkingArea.Top
         End If
 
     End Sub
