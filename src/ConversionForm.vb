@@ -31,9 +31,11 @@ Public Class ConversionForm
     ''' as the Cancel button, so a modal ShowDialog returns Cancel either way.
     ''' </summary>
     Private Sub ConversionForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        e.Cancel = True
-        DialogResult = Windows.Forms.DialogResult.Cancel
-        Me.Hide()
+        If e.CloseReason = Windows.Forms.CloseReason.UserClosing Then
+            e.Cancel = True
+            DialogResult = Windows.Forms.DialogResult.Cancel
+            Me.Hide()
+        End If
     End Sub
 
 
@@ -65,16 +67,16 @@ Public Class ConversionForm
         r = Screen.FromControl(Me)
 
         ' Check to see if the form goes beyond the right or bottom edge of the screen
-        If (Me.Left + Me.Width) >= r.WorkingArea.Width Then Me.Left = CInt(r.WorkingArea.Width - Me.Width)
-        ' The right and bottom checks compare against the working area's width and height measured
-        ' from zero, pulling the form back so its far edge sits at that limit.
-        If (Me.Top + Me.Height) >= r.WorkingArea.Height Then Me.Top = CInt(r.WorkingArea.Height - Me.Height)
+        If (Me.Left + Me.Width) >= r.WorkingArea.Right Then Me.Left = CInt(r.WorkingArea.Right - Me.Width)
+        ' The right and bottom checks compare against the working area's right and bottom edges,
+        ' pulling the form back so its far edge sits at that limit.
+        If (Me.Top + Me.Height) >= r.WorkingArea.Bottom Then Me.Top = CInt(r.WorkingArea.Bottom - Me.Height)
 
         ' Check to see if the form goes beyond the left or top edge of the screen 
-        If Me.Left < 0 Then Me.Left = 0
+        If Me.Left < r.WorkingArea.Left Then Me.Left = r.WorkingArea.Left
         ' The left and top checks run last, so when the form is larger than the working area its
         ' top-left corner wins and stays on screen.
-        If Me.Top < 0 Then Me.Top = 0
+        If Me.Top < r.WorkingArea.Top Then Me.Top = r.WorkingArea.Top
     End Sub
 
 

@@ -23,10 +23,10 @@ Public Class SummaryForm
         Me.TopLevel = True
 
         Dim r As System.Windows.Forms.Screen = Screen.FromControl(Me)
-        If (Me.Left + Me.Width) >= r.WorkingArea.Width Then Me.Left = CInt(r.WorkingArea.Width - Me.Width)
-        If (Me.Top + Me.Height) >= r.WorkingArea.Height Then Me.Top = CInt(r.WorkingArea.Height - Me.Height)
-        If Me.Left < 0 Then Me.Left = 0
-        If Me.Top < 0 Then Me.Top = 0
+        If (Me.Left + Me.Width) >= r.WorkingArea.Right Then Me.Left = CInt(r.WorkingArea.Right - Me.Width)
+        If (Me.Top + Me.Height) >= r.WorkingArea.Bottom Then Me.Top = CInt(r.WorkingArea.Bottom - Me.Height)
+        If Me.Left < r.WorkingArea.Left Then Me.Left = r.WorkingArea.Left
+        If Me.Top < r.WorkingArea.Top Then Me.Top = r.WorkingArea.Top
     End Sub
 
 End Class
