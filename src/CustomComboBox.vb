@@ -23,10 +23,10 @@ Public Class CustomComboBox
 
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        ' The solid border is drawn around e.ClipRectangle, the area being repainted, before the
+        ' The solid border is drawn around the control's client area, after the
         ' base class paints.
-        ControlPaint.DrawBorder(e.Graphics, e.ClipRectangle, m_BorderColor, ButtonBorderStyle.Solid)
         MyBase.OnPaint(e)
+        ControlPaint.DrawBorder(e.Graphics, Me.ClientRectangle, m_BorderColor, ButtonBorderStyle.Solid)
     End Sub
 
 End Class
