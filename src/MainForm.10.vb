@@ -329,7 +329,9 @@ Partial Public Class MainForm
 
             ResizeChapterColumns()
         Catch ex As System.Runtime.InteropServices.COMException
-            StatusStrip1.Text = "Error : " & Hex(ex.ErrorCode)
+            ChaptersGridView.Rows.Clear()
+            PlayerChapterListComboBox.Items.Clear()
+            SummaryToolStripStatusLabel.Text = "Error : " & Hex(ex.ErrorCode)
         End Try
     End Sub
 
@@ -445,7 +447,7 @@ Partial Public Class MainForm
                             chapterName = qtChapter.Name
                             ' Chapter start plus the offset of all earlier files gives the
                             ' chapter's position in the joined project.
-                            chapterTime = qtChapter.StartTime + position
+                            chapterTime = ConvertTimescaleLength(qtChapter.StartTime, qtTimescale, MoviesTimescale) + position
 
                             ' The blank test uses the name as read, before any cleaning below
                             ' changes it.
@@ -499,7 +501,7 @@ Partial Public Class MainForm
                                 chapterNumber += 1
 
                                 ' Convert the time stamp into a string
-                                timestamp = GetTimeCodeFromLength(chapterTime, qtTimescale)
+                                timestamp = GetTimeCodeFromLength(chapterTime, MoviesTimescale)
 
                                 PlayerChapterListComboBox.Items.Add(chapterName)
 
