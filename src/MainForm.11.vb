@@ -147,7 +147,7 @@ Partial Public Class MainForm
 
             ' A COM failure stops the rebuild partway through, and the status strip shows the
             ' HRESULT in hex.
-            StatusStrip1.Text = "Error : " & Hex(ex.ErrorCode)
+            SummaryToolStripStatusLabel.Text = "Error : " & Hex(ex.ErrorCode)
 
         End Try
 
@@ -625,9 +625,8 @@ Partial Public Class MainForm
                 'assume import of chapter file.  If chapters do not exist, import
                 'chapter file for initial start chapters.
                 If ChaptersGridView.RowCount > 0 Then
-                    ' This extension check is case-sensitive, so ".CSV" falls through to the image
-                    ' branch.
-                    If Path.GetExtension(s(0)) = ".chap" Or Path.GetExtension(s(0)) = ".csv" Then
+                    ' This extension check ignores case, so ".CSV" is imported like ".csv".
+                    If Path.GetExtension(s(0)).ToLowerInvariant() = ".chap" Or Path.GetExtension(s(0)).ToLowerInvariant() = ".csv" Then
                         ImportChapters(s(0))
 
                     Else
