@@ -169,7 +169,7 @@ Partial Public Class MainForm
         If e.ColumnIndex = CDGVStartTimeIndex Then
             ' A length of 8 means HH:MM:SS without milliseconds. For example, "00:01:30" becomes
             ' "00:01:30.000" if that passes ValidateTimeString.
-            If ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Length = 8 Then
+            If CStr(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).Length = 8 Then
                 TimeStr = ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value + ".000"
                 If ValidateTimeString(TimeStr) Then
                     ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = TimeStr
@@ -181,7 +181,7 @@ Partial Public Class MainForm
                 ' The first character is dropped as the sign. For example, "+00:00:30" becomes
                 ' "00:00:30.000", which is added to the previous row's time after both are
                 ' converted with MoviesTimescale, and the sum is converted back to a time code.
-                If ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Contains("+") Then
+                If CStr(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).Contains("+") Then
                     ' If the '+' though '- 'precedes the time code i.e. "00:00:00:000"the happily take care of it
                     TimeStr = ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Substring(1)
                     Dim CurrentLength As Long
@@ -194,7 +194,7 @@ Partial Public Class MainForm
                     End If
                     ' The base for the shift is the start time of the row directly above, not this
                     ' row's old value.
-                    CurrentTimeStr = ChaptersGridView.Rows(e.RowIndex - 1).Cells(e.ColumnIndex).Value.ToString
+                    CurrentTimeStr = CStr(ChaptersGridView.Rows(e.RowIndex - 1).Cells(e.ColumnIndex).Value)
                     ' If either string is not a valid time, the cell keeps the raw "+..." text,
                     ' and the error from CellValidating stays.
                     If ValidateTimeString(TimeStr) And ValidateTimeString(CurrentTimeStr) Then
@@ -210,7 +210,7 @@ Partial Public Class MainForm
                 ' This check runs on the value the "+" branch may just have written, but a
                 ' converted HH:MM:SS.mmm time contains no "-", so only one branch changes the
                 ' cell.
-                If ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Contains("-") Then
+                If CStr(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).Contains("-") Then
                     ' only dealing with '- ' as opoosed to + a simple '-' can still happily be dealt with. The minute you precede the time with '-' any way.
                     TimeStr = ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.Substring(1)
                     Dim CurrentLength As Long
@@ -221,7 +221,7 @@ Partial Public Class MainForm
                     If TimeStr.Length = 8 Then
                         TimeStr = TimeStr + ".000"
                     End If
-                    CurrentTimeStr = ChaptersGridView.Rows(e.RowIndex - 1).Cells(e.ColumnIndex).Value.ToString
+                    CurrentTimeStr = CStr(ChaptersGridView.Rows(e.RowIndex - 1).Cells(e.ColumnIndex).Value)
                     If ValidateTimeString(TimeStr) And ValidateTimeString(CurrentTimeStr) Then
                         CurrentLength = GetLengthFromTimeCode(CurrentTimeStr, Me.MoviesTimescale)
                         AdjustmentLength = GetLengthFromTimeCode(TimeStr, Me.MoviesTimescale)
@@ -247,7 +247,7 @@ Partial Public Class MainForm
                 ' The error is removed only if the now-final value is well formed and not beyond
                 ' TotalMovieDuration. The full duplicate rescan then runs whether or not it was
                 ' removed.
-                If ValidateTimeString(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString()) And (GetNumbersOutOfString(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.ToString) <= GetNumbersOutOfString(Me.TotalMovieDuration)) Then
+                If ValidateTimeString(CStr(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)) AndAlso (GetNumbersOutOfString(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.ToString) <= GetNumbersOutOfString(Me.TotalMovieDuration)) Then
                     ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = String.Empty
                 End If
                 CheckForDuplicateChapters()
