@@ -397,7 +397,7 @@ Partial Public Class MainForm
         Dim MyString As String, CheckString As String
         Dim ValidChapterTimeException As Boolean, ValidChapterFormatException As Boolean
         Dim MyCount As Integer, MyChapterString() As String
-        Dim ChapterFileReader As StreamReader, ExceptionCounter As Integer
+        Dim ChapterFileReader As StreamReader = Nothing, ExceptionCounter As Integer
 
         'Disable this function if AutoBuilding
         If AutoBuildInProcess Then
@@ -428,7 +428,7 @@ Partial Public Class MainForm
                     ExceptionCounter = 1
 
                     'The following test is necessary to ensure that existing chapters are cleared before data is read from the .chap file
-                    If Path.GetExtension(MyChapterFileName) = ".chap" Then
+                    If String.Equals(Path.GetExtension(MyChapterFileName), ".chap", StringComparison.OrdinalIgnoreCase) Then
                         ChaptersGridView.Rows.Clear()
                         ChapterFileReader = New StreamReader(MyChapterFileName)
                         Do
@@ -443,6 +443,9 @@ Partial Public Class MainForm
                                 'This is for .chap files only
 
                                 MyString = Strings.Right(MyString, MyString.Length - InStr(MyString, "="))
+                                If CheckString Is Nothing Then
+                                    CheckString = ""
+                                End If
                                 CheckString = Strings.Right(CheckString, CheckString.Length - InStr(CheckString, "="))
                                 If ValidateTimeString(MyString) Then
                                     'MyString is a validly formatted time
@@ -496,7 +499,7 @@ Partial Public Class MainForm
                             MyString = MyString & "detected on line " & ValidChapterTimeExceptionStartLine.ToString
                             MessageBoxEx.MyMsgBox(MyString, MsgBoxStyle.Exclamation, "Chapter Time Error")
                         End If
-                    ElseIf Path.GetExtension(MyChapterFileName) = ".csv" Then
+                    ElseIf String.Equals(Path.GetExtension(MyChapterFileName), ".csv", StringComparison.OrdinalIgnoreCase) Then
                         ' ReadCSVFileToChaptersGridView also clears the grid itself, so both
                         ' formats start from an empty list.
                         ChaptersGridView.Rows.Clear()
@@ -549,6 +552,9 @@ Partial Public Class MainForm
             Me.TopMost = False
             Application.DoEvents()
         Catch ex As Exception
+            If ChapterFileReader IsNot Nothing Then
+                ChapterFileReader.Close()
+            End If
             MyString = "The file could not be read:" & vbCrLf
             MyString &= ex.Message
             MessageBoxEx.MyMsgBox(MyString, MsgBoxStyle.Exclamation, "File Read Error")
