@@ -53,12 +53,12 @@ Partial Public Class MainForm
             For Each MyRow In ChaptersGridView.Rows
                 MyString = ""
                 ' The start time field begins with an equals sign and a quote, as the banner asks
-                ' for Excel; for a start time of 00:01:30.23 this line adds "=""00:01:30.23", to
+                ' for Excel; for a start time of 00:01:30.23 this line adds "=""00:01:30.23""", to
                 ' the row text.
-                MyString &= """=""""" & CStr(MyRow.Cells(CDGVStartTimeIndex).Value) & ""","
+                MyString &= """=""""" & CStr(MyRow.Cells(CDGVStartTimeIndex).Value) & """"""","
                 ' Chapter names are wrapped in quotes so a comma inside a name stays in one field;
-                ' a quote character inside a name is written as is.
-                MyString &= """" & CStr(MyRow.Cells(CDGVChapterNameIndex).Value) & ""","
+                ' a quote character inside a name is written doubled.
+                MyString &= """" & Replace(CStr(MyRow.Cells(CDGVChapterNameIndex).Value), """", """""") & ""","
                 ' The last field has no trailing comma, so every data line has exactly three
                 ' fields; an empty image cell gives an empty quoted field.
                 MyString &= """" & CStr(MyRow.Cells(CDGVImageFileNameIndex).Value) & """"
@@ -840,6 +840,7 @@ Partial Public Class MainForm
                 End If
             End If
         Catch Ex1 As System.Runtime.InteropServices.COMException
+            MessageBoxEx.MyMsgBox(Ex1.Message, MsgBoxStyle.Exclamation, "Load Metadata Error")
         End Try
     End Sub
 End Class
