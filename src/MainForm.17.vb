@@ -522,12 +522,16 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function WriteMetadataXML(ByVal sFileName As String) As String
 
+        Dim xmlWriter As XmlTextWriter = Nothing
+        Dim p As BinaryReader = Nothing
+        Dim artwork As FileStream = Nothing
+
         Try
 
             WriteMetadataXML = ""
 
             'generates the metadata xml file 
-            Dim xmlWriter As New XmlTextWriter(sFileName, System.Text.Encoding.UTF8)
+            xmlWriter = New XmlTextWriter(sFileName, System.Text.Encoding.UTF8)
             xmlWriter.Formatting = Formatting.Indented
             xmlWriter.Indentation = 4
             xmlWriter.WriteStartDocument()
@@ -598,10 +602,8 @@ Partial Public Class MainForm
             BytesRead = 0
 
             If MyImageFileName <> "" Then
-                Dim p As BinaryReader
-                Dim artwork As FileStream
                 ' FileShare.Read lets other readers open the image while it is being embedded.
-                artwork = New FileStream(MyImageFileName, FileMode.OpenOrCreate, FileAccess.Read, FileShare.Read)
+                artwork = New FileStream(MyImageFileName, FileMode.Open, FileAccess.Read, FileShare.Read)
                 xmlWriter.WriteStartElement("CoverArt")
                 p = New BinaryReader(artwork)
                 ' The loop ends after the first read that returns fewer than 1000 bytes. A
@@ -624,6 +626,14 @@ Partial Public Class MainForm
 
         Catch ex As Exception
             WriteMetadataXML = "The following error occurred: " & ex.Message
+            If p IsNot Nothing Then p.Close()
+            If artwork IsNot Nothing Then artwork.Close()
+            If xmlWriter IsNot Nothing Then
+                Try
+                    xmlWriter.Close()
+                Catch
+                End Try
+            End If
         End Try
 
     End Function
@@ -636,11 +646,13 @@ Partial Public Class MainForm
     ''' </summary>
     Public Function ReadMetadataXML(ByVal sFileName As String) As String
 
+        Dim xmlReader As XmlTextReader = Nothing
+
         Try
 
             ReadMetadataXML = sFileName
             'imports the metadata xml file 
-            Dim xmlReader As New XmlTextReader(sFileName)
+            xmlReader = New XmlTextReader(sFileName)
             ' With no resolver, the reader fetches no external resources such as DTDs.
             xmlReader.XmlResolver = Nothing
             Dim strElementValue As String = ""
@@ -690,11 +702,11 @@ Partial Public Class MainForm
                                 ' This is the same path GetArtwork uses, so either import replaces
                                 ' the artwork the other extracted.
                                 imageFileName = MyTempDir & My.Settings.ExtractedArtworkFilename
-                                artwork = New FileStream(imageFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
                                 ' Malformed base64 throws a FormatException, which the outer
                                 ' handler turns into the returned error text. Fields set before
                                 ' that point keep their new values.
                                 buffer = Convert.FromBase64String(value)
+                                artwork = New FileStream(imageFileName, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
                                 p = New BinaryWriter(artwork)
                                 p.Write(buffer)
                                 p.Flush()
@@ -713,6 +725,7 @@ Partial Public Class MainForm
 
         Catch ex As Exception
             ReadMetadataXML = "The following error occurred: " & ex.Message
+            If xmlReader IsNot Nothing Then xmlReader.Close()
         End Try
 
     End Function
@@ -745,6 +758,9 @@ Partial Public Class MainForm
                 ClearMetadata()
                 MyFileName = OpenFileDialog1.FileName
                 Dim Retcode As String = ReadMetadataXML(MyFileName)
+                If Retcode.StartsWith("The following error occurred: ") Then
+                    MessageBoxEx.MyMsgBox(Retcode, MsgBoxStyle.Exclamation, "Metadata Import Error")
+                End If
                 TabControlEX1.SelectTab(MetadataTab)
                 My.Settings.LastUsedInputDirectory = My.Computer.FileSystem.GetParentPath(OpenFileDialog1.FileName)
             End If
