@@ -264,6 +264,7 @@ Partial Public Class MainForm
                 ' extension, so the copy keeps its image type while LoadArtwork and any resize
                 ' work on the copy rather than the user's file.
                 MyNewFilename = System.IO.Path.GetTempFileName
+                System.IO.File.Delete(MyNewFilename)
                 'Don't forget to handle the file extension
                 MyNewFilename = System.IO.Path.ChangeExtension(MyNewFilename, System.IO.Path.GetExtension(MyFilename))
                 ' File.Copy without overwrite throws if the target already exists, and the Catch
@@ -316,7 +317,9 @@ Partial Public Class MainForm
                 MyCaption = myimage.Width & " W x " & myimage.Height & " H"
 
                 ArtLabel.Text = MyCaption
+                Dim OldImage As Image = ArtworkPictureBox.Image
                 ArtworkPictureBox.Image = myimage
+                If OldImage IsNot Nothing Then OldImage.Dispose()
                 MyImageFileName = filename
                 MyImageFileWidth = CStr(myimage.Width)
                 MyImageFileHeight = CStr(myimage.Height)
@@ -407,18 +410,19 @@ Partial Public Class MainForm
             End Try
         End If
 
+        flag_graphic1.Dispose()
         PrepChapterImage = CType(ChapImg, System.Drawing.Bitmap)
     End Function
 
     ''' <summary>
-    ''' Encodes the bitmap as JPEG into memory and returns the stream's buffer. The bitmap is
+    ''' Encodes the bitmap as JPEG into memory and returns the stream's contents. The bitmap is
     ''' disposed here, so callers hand it over and must not use it afterwards.
     ''' </summary>
     Private Function BmpToBytes_MemStream(ByVal bmp As Bitmap) As Byte()
         Dim MyStream As New MemoryStream
         bmp.Save(MyStream, System.Drawing.Imaging.ImageFormat.Jpeg)
-        'alternatively, I can use MyStream.ToArray
-        Dim MyBuffer As Byte() = MyStream.GetBuffer()
+        'ToArray returns only the bytes written, unlike GetBuffer
+        Dim MyBuffer As Byte() = MyStream.ToArray()
         bmp.Dispose()
         MyStream.Close()
         BmpToBytes_MemStream = MyBuffer
@@ -543,7 +547,12 @@ Partial Public Class MainForm
             Dim result As DialogResult = SaveFileDialog1.ShowDialog(Me)
             'act on result
             If result = DialogResult.OK Then
-                ArtworkPictureBox.Image.Save(SaveFileDialog1.FileName)
+                Dim MyExt As String = System.IO.Path.GetExtension(SaveFileDialog1.FileName).ToLower
+                If MyExt = ".jpg" Or MyExt = ".jpeg" Then
+                    ArtworkPictureBox.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                Else
+                    ArtworkPictureBox.Image.Save(SaveFileDialog1.FileName)
+                End If
             End If
         Else
             'present error message
@@ -704,12 +713,18 @@ Partial Public Class MainForm
         End If
 
         Dim sw As StreamWriter
+        Err.Clear()
         sw = File.CreateText(strStreamFileName)
         sw.Write(StrStreamOutput)
         sw.Close()
+        Dim WriteFailed As Boolean = (Err.Number <> 0)
         ' Unloads the movie after writing, the same as the QTtext builder, so the control is left
         ' empty for its next use.
         AxQTControl1.URL = ""
+        If WriteFailed Then
+            BuildMP4TextTrackFromChapGrid = ""
+            Exit Function
+        End If
         BuildMP4TextTrackFromChapGrid = strStreamFileName
     End Function
 
