@@ -253,9 +253,11 @@ Partial Public Class MainForm
 
                 ' Event listeners are removed before the URL is cleared and a fresh empty movie is
                 ' created.
-                Dim ae As QTEventListeners = CType(AxQTControl2.Movie, QTOLibrary.QTMovie).EventListeners
+                If Not AxQTControl2.Movie Is Nothing Then
+                    Dim ae As QTEventListeners = CType(AxQTControl2.Movie, QTOLibrary.QTMovie).EventListeners
 
-                ae.RemoveAll()
+                    ae.RemoveAll()
+                End If
 
                 AxQTControl2.URL = ""
                 AxQTControl2.CreateNewMovie(True)
