@@ -227,8 +227,8 @@ Partial Public Class MainForm
         If AutoBuildInProcess Then Exit Sub
         Dim XSeconds As Double = 5
         Dim Play As Boolean = False
-        If AxQTControl2.Movie.Rate = 1 Then Play = True
         If Not AxQTControl2.Movie Is Nothing Then
+            If AxQTControl2.Movie.Rate = 1 Then Play = True
             AxQTControl2.Movie.Pause()
             AxQTControl2.Movie.Time = Math.Max(AxQTControl2.Movie.Time - CInt(XSeconds * AxQTControl2.Movie.TimeScale), 0)
             TimeLabel.Text = GetTimeCodeFromLength(AxQTControl2.Movie.Time, AxQTControl2.Movie.TimeScale).Substring(0, 8)
@@ -246,8 +246,8 @@ Partial Public Class MainForm
         If AutoBuildInProcess Then Exit Sub
         Dim XSeconds As Double = 5
         Dim Play As Boolean = False
-        If AxQTControl2.Movie.Rate = 1 Then Play = True
         If Not AxQTControl2.Movie Is Nothing Then
+            If AxQTControl2.Movie.Rate = 1 Then Play = True
             AxQTControl2.Movie.Pause()
             AxQTControl2.Movie.Time = Math.Min(AxQTControl2.Movie.Time + CInt(XSeconds * AxQTControl2.Movie.TimeScale), TotalMovieLength)
             TimeLabel.Text = GetTimeCodeFromLength(AxQTControl2.Movie.Time, AxQTControl2.Movie.TimeScale).Substring(0, 8)
