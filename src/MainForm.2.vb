@@ -753,7 +753,7 @@ Partial Public Class MainForm
             e.Cancel = False
         End If
 
-        If QTMLFound = True Then
+        If QTMLFound = True AndAlso Not e.Cancel Then
             ' Pairs with the InitializeQTML call made in MainForm_Load under the same QTMLFound
             ' condition.
             QTMLClient.TerminateQTML(0)
