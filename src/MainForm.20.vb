@@ -18,6 +18,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Shared OutputLines As String
     Public iTunesFound As Boolean
+    Private MergeCompleted As Boolean
 
 #Region " Build "
 
@@ -28,14 +29,15 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub BuildAudiobookButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAudiobookButton.Click, SaveToolStripMenuItem.Click
 
-        ' Both flags are cleared only at the end of this handler, so every path through it must
-        ' reach the final two lines for later saves to work.
+        ' Both flags are cleared in the Finally block at the end of this handler, so every path
+        ' through it, including an error, leaves later saves working.
         If AutoBuildInProcess = True Then
             'this is a non-modal form so we must guard against an impatient user
             Exit Sub
         End If
         AutoBuildInProcess = True
         SaveInProcess = True
+        Try
         Dim MyBuildTotalTime As System.TimeSpan
         Dim MyBuildTotalTimeText As String _
             , CookedName As String
@@ -143,6 +145,9 @@ Partial Public Class MainForm
                     If Not FileIsLocked(MyOutputFileName) Then
                         'write out mp4 audio file
                         MergeMP4Audio()
+                        If Not MergeCompleted Then
+                            Exit Sub
+                        End If
 
                         HasChapterTracks = False
 
@@ -306,8 +311,14 @@ Partial Public Class MainForm
             AddButton.Select()
             System.Windows.Forms.Application.DoEvents()
         End If
-        AutoBuildInProcess = False
-        SaveInProcess = False
+        Finally
+            If Me.Cursor Is Cursors.WaitCursor Then
+                UnlockInterface()
+                Me.Cursor = Cursors.Default
+            End If
+            AutoBuildInProcess = False
+            SaveInProcess = False
+        End Try
     End Sub
 #End Region
 
@@ -324,6 +335,7 @@ Partial Public Class MainForm
         Dim MyIndex As Integer
         Dim MyInputFile As Object
         Try
+            MergeCompleted = True
             StatusBarLabel.Text = "Status:  Merging MP4 Audio"
             ProgressBar.Value = 0
             ProgressBar.Visible = True
@@ -394,8 +406,8 @@ Partial Public Class MainForm
                 End If
 
                 ' Each call appends one input to MyTempFile and gets that file's share so it can
-                ' advance the progress bar within its slice; a failed call is only logged and the
-                ' loop goes on to the next file.
+                ' advance the progress bar within its slice; a failed call is logged, the loop
+                ' goes on to the next file, and the temp file is then discarded rather than saved.
                 MyExitCode = libmp4v2.MP4ConcatenateAudio(MyInputFile.Cells(IFDGVFileNameIndex).Value, MyTempFile, MyClipPercent, ProgressBar)
                 If TotalMovieLength > 0 Then
                     'we are tuning from a file listing
@@ -412,13 +424,18 @@ Partial Public Class MainForm
                     OutputLines += "ConCat Success:  " + MyInputFile.Cells(IFDGVFileNameIndex).Value + " concatenated" + vbNewLine
                 Else
                     OutputLines += "ConCat Failure:  " + MyInputFile.Cells(IFDGVFileNameIndex).Value + " not concatenated" + vbNewLine
+                    MergeCompleted = False
                 End If
 
             Next
             System.Windows.Forms.Application.DoEvents()
             'now copy the temp file onto the destination file
 
-            If System.IO.File.Exists(MyOutputFileName) Then
+            If Not MergeCompleted Then
+                StatusBarLabel.Text = "Status:  Save Failed"
+                DeleteFile(MyTempFile)
+                OutputLines &= "Save Failure:  not all files were concatenated" & vbNewLine
+            ElseIf System.IO.File.Exists(MyOutputFileName) Then
                 'Delete it
                 If DeleteFile(MyOutputFileName) Then
                     My.Computer.FileSystem.MoveFile(MyTempFile, MyOutputFileName)
@@ -436,6 +453,7 @@ Partial Public Class MainForm
                     'Delete the temp file from here
                     DeleteFile(MyTempFile)
                     OutputLines &= "Save Failure:  unable to move temp file to output file" & vbNewLine
+                    MergeCompleted = False
                 End If
             Else
                 'Move the temp file to the output file
@@ -456,6 +474,7 @@ Partial Public Class MainForm
             System.Windows.Forms.Application.DoEvents()
         Catch ex As System.Runtime.InteropServices.COMException
             StatusBarLabel.Text = "MP4 Audio File Creation Error : " & Hex(ex.ErrorCode)
+            MergeCompleted = False
             Delay(1)
         End Try
     End Sub
@@ -589,6 +608,7 @@ Partial Public Class MainForm
 
                         'close the mp4 file
                         libmp4v2.MP4Close(MyMP4FileID)
+                        MyMP4FileID = 0
 
                     End If
                 Else
@@ -607,6 +627,10 @@ Partial Public Class MainForm
         Catch ex As System.Runtime.InteropServices.COMException
             StatusBarLabel.Text = "MP4 Chapter Creation Error : " & Hex(ex.ErrorCode)
             Delay(1)
+        Finally
+            If MyMP4FileID Then
+                libmp4v2.MP4Close(MyMP4FileID)
+            End If
         End Try
         ' MyResult stays False when the file is missing, cannot be opened, has no audio track, or
         ' a COM error occurs partway through the chapter loop.
