@@ -170,11 +170,11 @@ Partial Public Class MainForm
             ' The last chapter has no successor, so its end is the converted track length.
             If i = MyChapters.Count - 1 Then
                 StartTime = GetLengthFromTimeCode(MyChapters(i).StartTime, ChapterTrackTimeScale)
-                Duration = TimeScaleRound - StartTime
+                Duration = CULng(Max(0D, CDec(TimeScaleRound) - StartTime))
             Else
                 StartTime = GetLengthFromTimeCode(MyChapters(i).StartTime, ChapterTrackTimeScale)
                 NextStartTime = GetLengthFromTimeCode(MyChapters(i + 1).StartTime, ChapterTrackTimeScale)
-                Duration = NextStartTime - StartTime
+                Duration = CULng(Max(0L, NextStartTime - StartTime))
             End If
             TitleString = MyChapters(i).ChapterName
             StartTimeString = MyChapters(i).StartTime
@@ -352,15 +352,13 @@ Partial Public Class MainForm
                         Dim TrackN As Integer
                         Dim TrackM As Integer
                         If TrackNTextBox.Text <> String.Empty Then
-                            ' CInt throws on text that is not numeric, and the Catch below handles
-                            ' only COMException. Such input therefore leaves the method without
-                            ' closing the file or writing the log.
-                            TrackN = CInt(TrackNTextBox.Text)
+                            ' Text that is not numeric is sent as 0, like a blank box.
+                            TrackN = MetadataNumber(TrackNTextBox.Text)
                         Else
                             TrackN = 0
                         End If
                         If TrackMTextBox.Text <> String.Empty Then
-                            TrackM = CInt(TrackMTextBox.Text)
+                            TrackM = MetadataNumber(TrackMTextBox.Text)
                         Else
                             TrackM = 0
                         End If
@@ -378,12 +376,12 @@ Partial Public Class MainForm
                         Dim DiscN As Integer
                         Dim DiscM As Integer
                         If DiscNTextBox.Text <> String.Empty Then
-                            DiscN = CInt(DiscNTextBox.Text)
+                            DiscN = MetadataNumber(DiscNTextBox.Text)
                         Else
                             DiscN = 0
                         End If
                         If DiscMTextBox.Text <> String.Empty Then
-                            DiscM = CInt(DiscMTextBox.Text)
+                            DiscM = MetadataNumber(DiscMTextBox.Text)
                         Else
                             DiscM = 0
                         End If
@@ -428,6 +426,14 @@ Partial Public Class MainForm
 
 
     End Sub
+
+    Private Function MetadataNumber(ByVal Text As String) As Integer
+        Try
+            Return CInt(Text)
+        Catch ex As InvalidCastException
+            Return 0
+        End Try
+    End Function
 
     ''' <summary>
     ''' Entry point for the threaded metadata write. It copies every tag field and the tool string
