@@ -27,6 +27,7 @@ Partial Public Class MainForm
             Return
         End If
 
+        Try
         ' set metadata
 
         If MyMetadata.Genre <> String.Empty Then
@@ -127,10 +128,9 @@ Partial Public Class MainForm
         If MyMetadata.TrackN <> String.Empty Or MyMetadata.TrackM <> String.Empty Then
             Dim TrackNumber, TrackCount As Integer
 
-            ' CInt raises an exception for text it cannot convert to a number, and nothing in this
-            ' method catches it.
-            If MyMetadata.TrackN <> String.Empty Then TrackNumber = CInt(MyMetadata.TrackN) Else TrackNumber = 0
-            If MyMetadata.TrackM <> String.Empty Then TrackCount = CInt(MyMetadata.TrackM) Else TrackCount = 0
+            ' Text that is not numeric is sent as 0, like a missing side.
+            If MyMetadata.TrackN <> String.Empty Then TrackNumber = MetadataNumber(MyMetadata.TrackN) Else TrackNumber = 0
+            If MyMetadata.TrackM <> String.Empty Then TrackCount = MetadataNumber(MyMetadata.TrackM) Else TrackCount = 0
 
             If libmp4v2.MP4SetMetadataTrack(FileInfoPtr, TrackNumber, TrackCount) = True Then OutputLines = OutputLines & "Metadata Success:  Tracks set to """ & MyMetadata.TrackN & " of " & MyMetadata.TrackM & """" & vbCrLf Else OutputLines = OutputLines & "Metadata Failure:  Tracks not set to """ & MyMetadata.TrackN & " of " & MyMetadata.TrackM & """" & vbCrLf
         Else
@@ -142,8 +142,8 @@ Partial Public Class MainForm
         If MyMetadata.DiscN <> String.Empty Or MyMetadata.DiscM <> String.Empty Then
             Dim DiscNumber, DiscCount As Integer
 
-            If MyMetadata.DiscN <> String.Empty Then DiscNumber = CInt(MyMetadata.DiscN) Else DiscNumber = 0
-            If MyMetadata.DiscM <> String.Empty Then DiscCount = CInt(MyMetadata.DiscM) Else DiscCount = 0
+            If MyMetadata.DiscN <> String.Empty Then DiscNumber = MetadataNumber(MyMetadata.DiscN) Else DiscNumber = 0
+            If MyMetadata.DiscM <> String.Empty Then DiscCount = MetadataNumber(MyMetadata.DiscM) Else DiscCount = 0
 
             If libmp4v2.MP4SetMetadataDisk(FileInfoPtr, DiscNumber, DiscCount) = True Then OutputLines = OutputLines & "Metadata Success:  Discs set to """ & MyMetadata.DiscN & " of " & MyMetadata.DiscM & """" & vbCrLf Else OutputLines = OutputLines & "Metadata Failure:  Discs not set to """ & MyMetadata.DiscN & " of " & MyMetadata.DiscM & """" & vbCrLf
         Else
@@ -185,8 +185,10 @@ Partial Public Class MainForm
         ' The call's result is not logged.
         If AudioTrackId <> 0 Then libmp4v2.MP4SetTrackIntegerProperty(FileInfoPtr, AudioTrackId, StrToUTF8ByteArray("mdia.minf.stbl.stsd.*.esds.decConfigDescr.avgBitrate"), CInt(AudioAverageBitRate))
 
+        Finally
         ' close the file
         libmp4v2.MP4BasicClose(FileInfoPtr)
+        End Try
     End Sub
 
 #End Region
@@ -245,6 +247,7 @@ Partial Public Class MainForm
                 ' A failed open adds no log line; control falls through to the closing lines and
                 ' the log save.
                 If FileInfoPtr <> 0 Then
+                Try
 
                     Dim AudioTrackId As UInt32
                     AudioTrackId = libmp4v2.MP4FindTrackId(FileInfoPtr, 0, "soun", 0)
@@ -336,6 +339,7 @@ Partial Public Class MainForm
 
                             ' write imagedata using mp4v2.dll into the chapterimage track
                             libmp4v2.MP4AddChapterImage(FileInfoPtr, ChapterImageTrackId, ImageDuration, 0, imageData)
+                            If bmpchapterImage IsNot Nothing Then bmpchapterImage.Dispose()
 
                             ' build a message showing what image files were inputted
                             If WasImageDefaulted Then
@@ -358,8 +362,10 @@ Partial Public Class MainForm
 
                     End If
 
+                    Finally
                     ' close the file
                     libmp4v2.MP4Close(FileInfoPtr)
+                    End Try
 
                 End If
 
@@ -490,6 +496,7 @@ Partial Public Class MainForm
         Dim MP4FileInfoPtr As Integer = libmp4v2.MP4Modify(MyOutputFileName, 0, 0)
 
         If MP4FileInfoPtr <> 0 Then
+        Try
 
             Dim AudioTrackId As UInt32
             AudioTrackId = libmp4v2.MP4FindTrackId(MP4FileInfoPtr, 0, "soun", 0)
@@ -536,7 +543,7 @@ Partial Public Class MainForm
                         PreviousStartTime = GetLengthFromTimeCode(MyChapters(i).StartTime, ChapterImageTrackTimeScale)
                         StartTime = GetLengthFromTimeCode(MyChapters(i + 1).StartTime, ChapterImageTrackTimeScale)
                         ' A negative difference here raises OverflowException on the worker
-                        ' thread, where nothing catches it.
+                        ' thread, which ends the chapter loop and is logged as a failure.
                         ImageDuration = CULng(StartTime - PreviousStartTime)
                     Else
                         PreviousStartTime = GetLengthFromTimeCode(MyChapters(i).StartTime, ChapterImageTrackTimeScale)
@@ -556,6 +563,7 @@ Partial Public Class MainForm
 
                     ' write imagedata using mp4v2.dll into the chapterimage track
                     libmp4v2.MP4AddChapterImage(MP4FileInfoPtr, ChapterImageTrackId, ImageDuration, 0, imageData)
+                    If bmpchapterImage IsNot Nothing Then bmpchapterImage.Dispose()
 
                     ' build a message showing what image files were inputted
                     If WasImageDefaulted Then
@@ -572,8 +580,12 @@ Partial Public Class MainForm
 
             End If
 
+        Catch ex As Exception
+            OutputLines = OutputLines & "Chapter Image Failure: " & ex.Message & vbCrLf
+        Finally
             ' close the file
             libmp4v2.MP4Close(MP4FileInfoPtr)
+        End Try
 
         End If
 
