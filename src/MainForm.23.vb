@@ -66,6 +66,7 @@ Partial Public Class MainForm
                 ' A zero handle means the file could not be opened, so nothing is written and the
                 ' result stays False.
                 If iRet <> 0 Then
+                    Try
                     ' Index 0 with type soun picks the first audio track. Its id is both the
                     ' reference for the new track and the source of the duration and timescale.
                     iCurAudioTrackId = libmp4v2.MP4FindTrackId(iRet, 0, "soun", 0)
@@ -132,9 +133,11 @@ Partial Public Class MainForm
                         Next
                         WriteMP4URLTrack = True
                     End If
+                    Finally
                     ' The handle is closed whenever the open succeeded, whether or not an audio
                     ' track was found.
                     libmp4v2.MP4Close(iRet)
+                    End Try
                 End If
 
             Else
