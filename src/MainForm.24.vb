@@ -639,7 +639,7 @@ Partial Public Class MainForm
     ''' </summary>
     Public Function SaveTextToFile(ByVal strData As String, _
     ByVal FullPath As String, _
-   ByVal Append As Boolean, Optional ByVal ErrInfo As String = "") As Boolean
+   ByVal Append As Boolean, Optional ByRef ErrInfo As String = "") As Boolean
 
         Dim bAns As Boolean = False
         Dim objReader As StreamWriter
