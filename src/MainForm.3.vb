@@ -298,6 +298,7 @@ Partial Public Class MainForm
                 ' The whole project is reset, including the rows just added, and no book is built
                 ' on this path.
                 ClearAll()
+                UpdatingInputFiles = False
                 Me.Cursor = Cursors.Default
                 StatusBarLabel.Text = "Ready"
                 Application.DoEvents()
