@@ -263,6 +263,7 @@ Partial Public Class MainForm
             ' From here on, any run-time error in this procedure moves on to the next statement
             ' instead of leaving the loop.
             On Error Resume Next
+            Err.Clear()
             AxQTControl1.URL = CurrentFilepath
             ' If the control does not report the requested path, its URL is cleared so this file
             ' is never judged by a movie that belongs to something else.
@@ -340,13 +341,15 @@ Partial Public Class MainForm
                                         ' repairs of one file produce different names.
                                         RepairDirname = Format(RepairDateTime.Year, "0000") & Format(RepairDateTime.Month, "00") & Format(RepairDateTime.Day, "00") & Format(RepairDateTime.Hour, "00") & Format(RepairDateTime.Minute, "00") & Format(RepairDateTime.Second, "00")
                                         System.IO.File.Copy(CurrentFilepath, CurrentFilepath & "." & RepairDirname & ".bak")
-                                        MP4FileHandle = libmp4v2.MP4Modify(CurrentFilepath, 0, 0)
-                                        ' The movie timescale is set to the audio track's
-                                        ' timescale. In the example above, 88200 becomes 44100, so
-                                        ' the movie duration 441000 reads as 10 s.
-                                        NewMovieTimescale = MP4FileTrackTimescale
-                                        hresult2 = libmp4v2.MP4SetTimeScale(MP4FileHandle, NewMovieTimescale)
-                                        libmp4v2.MP4BasicClose(MP4FileHandle)
+                                        If Err.Number = 0 Then
+                                            MP4FileHandle = libmp4v2.MP4Modify(CurrentFilepath, 0, 0)
+                                            ' The movie timescale is set to the audio track's
+                                            ' timescale. In the example above, 88200 becomes 44100, so
+                                            ' the movie duration 441000 reads as 10 s.
+                                            NewMovieTimescale = MP4FileTrackTimescale
+                                            hresult2 = libmp4v2.MP4SetTimeScale(MP4FileHandle, NewMovieTimescale)
+                                            libmp4v2.MP4BasicClose(MP4FileHandle)
+                                        End If
                                         ' The repaired file is reopened in both libraries and its
                                         ' audio tracks are read again, so the checks below see the
                                         ' new values.
@@ -392,8 +395,15 @@ Partial Public Class MainForm
 
                                 'we can add directly to gridview or later when we pass allfiles back to InputFiles_DragDrop
                                 myMsgArray = New String() {RowCounter, CurrentFilepath, MyStartFileDuration, CurrentFileMoviesDuration}
-                                MyArrayList.Add(myMsgArray)
-                                RowCounter = RowCounter + 1
+                                If Err.Number = 0 Then
+                                    MyArrayList.Add(myMsgArray)
+                                    RowCounter = RowCounter + 1
+                                Else
+                                    MyMsg = ControlChars.Quote & CurrentFilename & ControlChars.Quote & vbCrLf
+                                    MyMsg = MyMsg & "could not be read completely." & vbCrLf
+                                    MyMsg = MyMsg & "File was not added to the file list."
+                                    MessageBoxEx.MyMsgBox(MyMsg, MsgBoxStyle.Exclamation, "File Error")
+                                End If
                                 ' Lets the form repaint and handle input between files. Message
                                 ' boxes and progress updates happen inside this loop.
                                 Application.DoEvents()
