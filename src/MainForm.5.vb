@@ -343,7 +343,12 @@ Partial Public Class MainForm
                     ' The backup sits beside the original as the full path plus a fourteen-digit
                     ' year-month-day-hour-minute-second stamp and ".bak". File.Copy does not
                     ' overwrite an existing backup of that name.
+                    Err.Clear()
                     File.Copy(InvalidFile.FileFullPath, InvalidFile.FileFullPath & "." & BackupTimeString & ".bak")
+                    If Err.Number <> 0 Then
+                        Err.Clear()
+                        Continue For
+                    End If
 
                     ' Sets the movie timescale to the audio media timescale, which makes the movie
                     ' duration match the audio length because both use the same duration count.
