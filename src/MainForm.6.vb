@@ -234,7 +234,7 @@ Partial Public Class MainForm
                                 ' calculated rate is 128000.
                                 If MoviesTimescale = FileInfo.MovieTimescale And MoviesChannels = FileInfo.AudioChannels And MoviesAudioFormat = FileInfo.AudioFormatSummary And (AudioAverageBitRate = FileInfo.AudioBitRate Or AudioAverageBitRate = FileInfo.AudioBitRateCalc) And AudioBitDepth = FileInfo.AudioBitDepth And AudioTrackTimescale = FileInfo.AudioTrackTimescale Then
                                     FilesOK.Add(FileInfo)
-                                ElseIf MoviesChannels = FileInfo.AudioChannels And MoviesAudioFormat = FileInfo.AudioFormatSummary And (AudioAverageBitRate = FileInfo.AudioBitRate Or AudioAverageBitRate = FileInfo.AudioBitRateCalc) And AudioBitDepth = FileInfo.AudioBitDepth And (Not MoviesTimescale = FileInfo.MovieTimescale Or Not AudioTrackTimescale = FileInfo.AudioTrackTimescale) Then
+                                ElseIf MoviesChannels = FileInfo.AudioChannels And MoviesAudioFormat = FileInfo.AudioFormatSummary And (AudioAverageBitRate = FileInfo.AudioBitRate Or AudioAverageBitRate = FileInfo.AudioBitRateCalc) And AudioBitDepth = FileInfo.AudioBitDepth And (Not MoviesTimescale = FileInfo.MovieTimescale Or Not AudioTrackTimescale = FileInfo.AudioTrackTimescale) And iTunesGoodVersionFound Then
                                     Dim ErrorString As String = ""
                                     ' The text shows the file's own values. For example, a movie
                                     ' timescale of 600 and an audio timescale of 44100 give
@@ -256,6 +256,7 @@ Partial Public Class MainForm
                                     ErrorSummaryList.Add(ErrorEntries)
                                 Else
                                     ErrorEntries = New String() {"", FileInfo.FileName, "AAC Encoding Does Not Match Other Files"}
+                                    ValidAudioFiles.Add(FileInfo)
                                     ErrorList.Add(ErrorEntries)
                                 End If
                             End If
@@ -281,7 +282,7 @@ Partial Public Class MainForm
                 .CancelButton = .CenterButton
             End With
 
-            MsgBoxString = "The " & ErrorList.Count & " files listed below were not recognized as a valid audio files." & vbNewLine
+            MsgBoxString = "The " & ValidAudioFiles.Count & " files listed below were not recognized as a valid audio files." & vbNewLine
             ' The error count can exceed the file count because one rejected file can carry
             ' several error rows.
             MsgBoxString = MsgBoxString & "A total of " & (ErrorList.Count) & " errors were found in " & ValidAudioFiles.Count & " files.  "
