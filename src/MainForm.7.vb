@@ -120,13 +120,14 @@ Partial Public Class MainForm
     Private Function IsAUFile(ByVal MyFile As String) As Boolean
         'Determines if the passed file is a valid .AU file
 
-        Dim MyStream As New FileStream(MyFile, FileMode.Open, FileAccess.Read)
+        Dim MyStream As FileStream = Nothing
         Dim MyByteArray(3) As Byte
         Dim MyRetVal As Boolean = False
         Dim MyResult As Integer
         Dim MyResultString As String
 
         Try
+            MyStream = New FileStream(MyFile, FileMode.Open, FileAccess.Read)
             If MyStream.Length > 4 Then
                 MyResult = MyStream.Read(MyByteArray, 0, 4)
                 MyResultString = UTF8ByteArrayToStr(MyByteArray)
@@ -141,7 +142,7 @@ Partial Public Class MainForm
 
         ' The stream is closed on both the success path and the exception path, because the Catch
         ' does not return early.
-        MyStream.Close()
+        If MyStream IsNot Nothing Then MyStream.Close()
 
         Return MyRetVal
     End Function
@@ -330,10 +331,10 @@ Partial Public Class MainForm
 
         'Update encoder settings
         Me.Cursor = Cursors.WaitCursor
-        ' Validation is attempted when at least one of the three lookups found an index. It is
-        ' skipped only when all three failed.
-        If MyMonoBitRateIndex >= 0 Or _
-            MyStereoBitRateIndex >= 0 Or _
+        ' Validation is attempted only when all three lookups found an index. It is
+        ' skipped when any of them failed.
+        If MyMonoBitRateIndex >= 0 And _
+            MyStereoBitRateIndex >= 0 And _
             MyAudioSampleRateIndex >= 0 Then
 
             ValidationResult = MyiTEncoder.ValidateSettings(MyStereoBitRateIndex, MyAudioSampleRateIndex, MyOptimizeForVoice, MyUseHE)
@@ -568,7 +569,9 @@ Partial Public Class MainForm
         End If
 
         'Input start
-        StartLoop = InputBox("Enter Starting Loop Number", "iTunes Encoder Tests", "1")
+        If Not Integer.TryParse(InputBox("Enter Starting Loop Number", "iTunes Encoder Tests", "1"), StartLoop) Then
+            Exit Sub
+        End If
 
         For StereoBR = 0 To 16
 
@@ -586,9 +589,10 @@ Partial Public Class MainForm
 
                                 If Counter >= StartLoop Then
 
-                                    ' Clearing GoodSettingsLog on each pass means each append
-                                    ' below writes only this combination's pass/fail line.
-                                    GoodSettingsLog = ""
+                                    ' Clearing GoodSettingsLog on each later pass means each append
+                                    ' below writes only this combination's pass/fail line; the
+                                    ' first pass keeps the header.
+                                    If Counter > StartLoop Then GoodSettingsLog = ""
                                     MyLogInfo = "Loop:" & Counter.ToString & ","
                                     MyLogInfo &= StereoBR.ToString & ","
                                     MyLogInfo &= SampleRate.ToString & ","
