@@ -408,7 +408,7 @@ Partial Public Class MainForm
 	''' same value as a successful one.
 	''' </summary>
 	Private Function WriteProjectXML(ByVal sFileName As String) As String
-		Dim MyXmlTextWriter As XmlTextWriter
+		Dim MyXmlTextWriter As XmlTextWriter = Nothing
 		Dim MyRow As DataGridViewRow
 		Dim MyResponse As String
 
@@ -586,16 +586,20 @@ Partial Public Class MainForm
 			If MyImageFileName <> "" Then
 				Dim MyCoverFilestream As FileStream
 				Dim MyCoverBinaryReader As BinaryReader
-				MyCoverFilestream = New FileStream(MyImageFileName, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Read, System.IO.FileShare.Read)
-				' CoverArt is opened before the metadata element is closed, so it is nested inside
-				' Chapter_and_Verse_Metadata.
-				MyXmlTextWriter.WriteStartElement("CoverArt")
-				MyCoverBinaryReader = New BinaryReader(MyCoverFilestream)
-				Do
-					ByteCount = MyCoverBinaryReader.Read(MyBinaryBuffer, 0, BufferSize)
-					MyXmlTextWriter.WriteBase64(MyBinaryBuffer, 0, ByteCount)
-				Loop Until BufferSize > ByteCount
-				MyCoverBinaryReader.Close()
+				MyCoverFilestream = New FileStream(MyImageFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+				Try
+					' CoverArt is opened before the metadata element is closed, so it is nested inside
+					' Chapter_and_Verse_Metadata.
+					MyXmlTextWriter.WriteStartElement("CoverArt")
+					MyCoverBinaryReader = New BinaryReader(MyCoverFilestream)
+					Do
+						ByteCount = MyCoverBinaryReader.Read(MyBinaryBuffer, 0, BufferSize)
+						MyXmlTextWriter.WriteBase64(MyBinaryBuffer, 0, ByteCount)
+					Loop Until BufferSize > ByteCount
+					MyCoverBinaryReader.Close()
+				Finally
+					MyCoverFilestream.Close()
+				End Try
 				MyXmlTextWriter.WriteEndElement()
 			End If
 
@@ -616,6 +620,9 @@ Partial Public Class MainForm
 			' Any exception, including MD5 or cover-file errors, becomes the returned message
 			' instead of propagating.
 			WriteProjectXML = "The following error occurred: " & ex.Message
+			If MyXmlTextWriter IsNot Nothing Then
+				MyXmlTextWriter.Close()
+			End If
 		End Try
 	End Function
 
