@@ -25,6 +25,7 @@ Partial Public Class MainForm
         ' Returns:  Any Error data if there was a problem.
 
         Dim myError As String
+        Dim xmlnode As XmlTextReader = Nothing
 
         ' Any exception thrown inside this block, including a failed string-to-number conversion
         ' of a value, skips the rest of the read and reaches the Catch at the end.
@@ -44,7 +45,7 @@ Partial Public Class MainForm
             ' paths no longer exist.
             Dim ProjectPath As String = My.Computer.FileSystem.GetParentPath(sFileName)  ' Get the project file's folder.
 
-            Dim xmlnode As XmlTextReader = New XmlTextReader(sFileName)
+            xmlnode = New XmlTextReader(sFileName)
             ' With no resolver, external DTDs and entities referenced by the project file are not
             ' fetched.
             xmlnode.XmlResolver = Nothing
@@ -348,8 +349,8 @@ Partial Public Class MainForm
                                         ' LoadArtwork then displays it from there. Invalid Base64
                                         ' makes FromBase64String throw a FormatException, which
                                         ' ends the whole read through the outer Catch.
-                                        Dim mycstream As New FileStream(MyCoverArtFilename, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.Read)
                                         Dim myimagetxt = Convert.FromBase64String(elementValue)
+                                        Dim mycstream As New FileStream(MyCoverArtFilename, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
                                         Dim myoutwriter As New BinaryWriter(mycstream)
                                         myoutwriter.Write(myimagetxt)
                                         myoutwriter.Flush()
@@ -426,7 +427,9 @@ Partial Public Class MainForm
 
             ' The first input file sets the movie and audio variables, including MoviesTimescale.
             ' This call has to come before the conversion below, which uses that timescale.
-            SetMovieAudioPublicVariables(CStr(InputFilesGridView.Rows(0).Cells(IFDGVFileNameIndex).Value))
+            If InputFilesGridView.RowCount > 0 Then
+                SetMovieAudioPublicVariables(CStr(InputFilesGridView.Rows(0).Cells(IFDGVFileNameIndex).Value))
+            End If
             TotalMovieLength = movieduration
             ' The summed input lengths are converted to a timecode with the timescale just read
             ' from the first file.
@@ -489,6 +492,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             ' The trace is replaced, so on failure the caller gets only this message.
             myError = "The following error occurred: " & ex.Message
+            If xmlnode IsNot Nothing Then xmlnode.Close()
             Cursor = Cursors.Default
         End Try
 
@@ -722,6 +726,8 @@ Partial Public Class MainForm
             OpenFileDialog1.Title = "Select CVP File to Import Project data From"
             Dim myDlgResult As DialogResult = OpenFileDialog1.ShowDialog(Me)
             If myDlgResult = Windows.Forms.DialogResult.OK Then
+                ' The save question was already answered above, so it is not asked again.
+                ProjectDirty = False
                 ' Opening is passed to OpenProject, the same path a recent-list click takes.
                 OpenProject(OpenFileDialog1.FileName)
             End If
@@ -765,6 +771,11 @@ Partial Public Class MainForm
                 ' ///////////////////////////////////////////////////////////////////////////////////////////////////////////////
 
                 Dim myError As String = ReadProjectXML(MyFile)
+                Dim myReadFailed As Boolean = myError.StartsWith("The following error occurred: ")
+                If myReadFailed Then
+                    MessageBoxEx.MyMsgBox(myError, MsgBoxStyle.Critical, "Project File Error")
+                    ClearAll()
+                End If
 
                 ' Switch to the input files tab.
                 TabControlEX1.SelectTab(InputFilesTab)
@@ -775,10 +786,12 @@ Partial Public Class MainForm
 
                 ' Note that this procedure unlocks all interface elements because 
                 ' it assumes a project is opened.
-                ExistingProjectOpen = True
-                ' For example, "D:\Proj\Book.cvp" gives the "Book" project, which appears in the
-                ' save prompt.
-                CurrentProjectName = "the """ & Path.GetFileNameWithoutExtension(MyFile) & """ project"
+                If Not myReadFailed Then
+                    ExistingProjectOpen = True
+                    ' For example, "D:\Proj\Book.cvp" gives the "Book" project, which appears in the
+                    ' save prompt.
+                    CurrentProjectName = "the """ & Path.GetFileNameWithoutExtension(MyFile) & """ project"
+                End If
 
                 ' The loaded state counts as saved, even though reading the file added rows and
                 ' set values.
