@@ -1023,7 +1023,7 @@ Partial Class MainForm
         Me.Number.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.None
         DataGridViewCellStyle11.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle11.BackColor = System.Drawing.Color.FromArgb(CType(CType(249, Byte), Integer), CType(CType(250, Byte), Integer), CType(CType(253, Byte), Integer))
-        DataGridViewCellStyle11.NullValue = "Nothing"
+        DataGridViewCellStyle11.NullValue = Nothing
         Me.Number.DefaultCellStyle = DataGridViewCellStyle11
         Me.Number.Frozen = True
         Me.Number.HeaderText = "No."
