@@ -46,18 +46,18 @@ Public Class MessageBoxEx
         ' or OkOnly, matches no branch. The picture then keeps whatever image an earlier call
         ' left, and no sound plays.
         If MyStyle = MsgBoxStyle.Critical Then
-            PictureBox.Image = System.Drawing.SystemIcons.Hand.ToBitmap()
+            SetPicture(System.Drawing.SystemIcons.Hand.ToBitmap())
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Hand)
         ElseIf MyStyle = MsgBoxStyle.Exclamation Then
-            PictureBox.Image = System.Drawing.SystemIcons.Exclamation.ToBitmap()
+            SetPicture(System.Drawing.SystemIcons.Exclamation.ToBitmap())
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
         ElseIf MyStyle = MsgBoxStyle.Information Then
-            PictureBox.Image = System.Drawing.SystemIcons.Information.ToBitmap()
+            SetPicture(System.Drawing.SystemIcons.Information.ToBitmap())
             ' Information pairs its icon with the Asterisk sound, since SystemSounds has no
             ' Information member.
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Asterisk)
         ElseIf MyStyle = MsgBoxStyle.Question Then
-            PictureBox.Image = System.Drawing.SystemIcons.Question.ToBitmap()
+            SetPicture(System.Drawing.SystemIcons.Question.ToBitmap())
             My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Question)
         End If
 
@@ -446,6 +446,12 @@ Public Class MessageBoxEx
 
     End Function
 
+    Private Sub SetPicture(ByVal NewImage As Image)
+        Dim OldImage As Image = PictureBox.Image
+        PictureBox.Image = NewImage
+        If OldImage IsNot Nothing Then OldImage.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Places the dialog over the centre of MainForm, then moves it back inside the working area of
     ''' the screen it lands on.
@@ -471,24 +477,24 @@ Public Class MessageBoxEx
         ' of the dialog.
         Dim scr As Screen = Screen.FromControl(Me)
 
-        ' The right and bottom edges are measured against the working area's width and height
-        ' taken from zero.
-        If Me.Left + Me.Width >= scr.WorkingArea.Width Then
-            Me.Left = scr.WorkingArea.Width - Me.Width
+        ' The right and bottom edges are measured against the working area's right and bottom
+        ' bounds.
+        If Me.Left + Me.Width >= scr.WorkingArea.Right Then
+            Me.Left = scr.WorkingArea.Right - Me.Width
         End If
 
-        If Me.Top + Me.Height >= scr.WorkingArea.Height Then
-            Me.Top = scr.WorkingArea.Height - Me.Height
+        If Me.Top + Me.Height >= scr.WorkingArea.Bottom Then
+            Me.Top = scr.WorkingArea.Bottom - Me.Height
         End If
 
         ' Left and top are clamped after right and bottom, so a dialog larger than the working
         ' area keeps its top-left corner visible.
-        If Me.Left < 0 Then
-            Me.Left = 0
+        If Me.Left < scr.WorkingArea.Left Then
+            Me.Left = scr.WorkingArea.Left
         End If
 
-        If Me.Top < 0 Then
-            Me.Top = 0
+        If Me.Top < scr.WorkingArea.Top Then
+            Me.Top = scr.WorkingArea.Top
         End If
     End Sub
 
