@@ -122,17 +122,17 @@ Partial Public Class MetadataHelper
         Me.TopLevel = True
         ' make sure we are not offscreen
         Dim myScreen As Screen = Screen.FromControl(Me)
-        ' These clamps compare against the working area's width and height. A dialog whose right
+        ' These clamps compare against the working area's right and bottom edges. A dialog whose right
         ' or bottom edge reaches those values is moved so that edge sits on them, and the last two
-        ' lines stop it going past zero at the left or top.
-        If Left + Me.Width >= myScreen.WorkingArea.Width Then
-            Me.Left = myScreen.WorkingArea.Width - Me.Width
+        ' lines stop it going past the working area's left or top edge.
+        If Left + Me.Width >= myScreen.WorkingArea.Right Then
+            Me.Left = myScreen.WorkingArea.Right - Me.Width
         End If
-        If Top + Me.Height >= myScreen.WorkingArea.Height Then
-            Me.Top = myScreen.WorkingArea.Height - Me.Height
+        If Top + Me.Height >= myScreen.WorkingArea.Bottom Then
+            Me.Top = myScreen.WorkingArea.Bottom - Me.Height
         End If
-        If Left < 0 Then Left = 0
-        If Top < 0 Then Top = 0
+        If Left < myScreen.WorkingArea.Left Then Left = myScreen.WorkingArea.Left
+        If Top < myScreen.WorkingArea.Top Then Top = myScreen.WorkingArea.Top
 
     End Sub
 
@@ -411,6 +411,15 @@ Partial Public Class MetadataHelper
 
             SearchResultsLabel.Text = ""
             ToolStripStatusLabel1.Text = "Search Cancelled by User."
+            MetadataSearchResultsLabel.Text = "Metadata Search Results"
+
+            ClearResults()
+
+        ElseIf e.Error IsNot Nothing Then
+
+            My.Computer.Audio.PlaySystemSound(Media.SystemSounds.Exclamation)
+            SearchResultsLabel.Text = "Search failed."
+            ToolStripStatusLabel1.Text = "Search Error:  " & e.Error.Message
             MetadataSearchResultsLabel.Text = "Metadata Search Results"
 
             ClearResults()
