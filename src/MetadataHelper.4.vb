@@ -94,6 +94,7 @@ Partial Public Class MetadataHelper
         GroupingResultTextBox.Text = Record("Series")
 
         'Fill Genre Tab
+        GenreResultTextBox.Text = ""
         If Record("Subjects") <> "" Then
             ' Each comma-separated subject is trimmed and mapped through GenreTranslator, and only
             ' subjects that yield a non-empty genre take part.
@@ -208,12 +209,15 @@ Partial Public Class MetadataHelper
                 CombinedString = CombinedString.Replace(vbCrLf & vbCrLf, vbCrLf)
             Loop
             CommentsResultTextBox.Text = LimitWithElipsesOnWordBoundary(CombinedString, 255)
+        Else
+            CommentsResultTextBox.Text = ""
         End If
 
         'Fill Grouping Tab
         GroupingResultTextBox.Text = Record("Series")
 
         'Fill Genre Tab
+        GenreResultTextBox.Text = ""
         If Record("Categories") <> "" Then
             ' Same lowest-number-wins genre pick as for OverDrive subjects; change the two loops
             ' together to keep both catalogs ranked alike.
@@ -413,6 +417,7 @@ Partial Public Class MetadataHelper
         End If
         ' The space itself is dropped, because Substring stops just before it.
         Dim LastSpace As Integer = str.Substring(0, LengthLimit - 3).LastIndexOf(" ")
+        If LastSpace < 0 Then LastSpace = LengthLimit - 3
         Return str.Substring(0, LastSpace) & "…"
     End Function
 
@@ -473,6 +478,7 @@ Partial Public Class MetadataHelper
             g.DrawImage(myBitmap, New Rectangle(0, CInt(drop), myBitmap.Width, myBitmap.Height))
         End If
 
+        g.Dispose()
         Return newBitmap
     End Function
 
@@ -828,7 +834,7 @@ Partial Public Class MetadataHelper
                 ProgramChangedAllCheckBox = True
                 AllCheckBox.CheckState = CheckState.Unchecked
             Else
-                ProgramChangedAllCheckBox = True
+                If AllCheckBox.CheckState <> CheckState.Indeterminate Then ProgramChangedAllCheckBox = True
                 AllCheckBox.CheckState = CheckState.Indeterminate
             End If
         End If
