@@ -284,20 +284,16 @@ Public Class MyWebClient
     End Function
 
     ''' <summary>
-    ''' Asynchronous counterpart of the overload above. Unlike the synchronous one, any exception
-    ''' from the base call is caught here and Nothing is returned in place of a response.
+    ''' Asynchronous counterpart of the overload above. As with the synchronous one, any exception
+    ''' from the base call passes on to the caller.
     ''' </summary>
     Protected Overrides Function GetWebResponse(ByVal request As System.Net.WebRequest, ByVal result As System.IAsyncResult) As System.Net.WebResponse
 
         Dim response As Net.HttpWebResponse
 
-        Try
-            response = MyBase.GetWebResponse(request, result)
-            _CookiesResponse = response.Cookies
-            GetWebResponse = response
-        Catch ex As Exception
-            GetWebResponse = Nothing
-        End Try
+        response = MyBase.GetWebResponse(request, result)
+        _CookiesResponse = response.Cookies
+        GetWebResponse = response
 
     End Function
 
