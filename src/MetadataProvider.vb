@@ -363,9 +363,9 @@ Public Class MetadataProvider
         'Declarations
         Dim ReturnTextStr As String = HTMLCodeStr
 
-        ReturnTextStr = ReturnTextStr.Replace("\n", " ")
-        ReturnTextStr = ReturnTextStr.Replace("\t", " ")
-        ReturnTextStr = System.Text.RegularExpressions.Regex.Replace(ReturnTextStr, "\\s+", "  ")
+        ReturnTextStr = ReturnTextStr.Replace(vbLf, " ")
+        ReturnTextStr = ReturnTextStr.Replace(vbTab, " ")
+        ReturnTextStr = System.Text.RegularExpressions.Regex.Replace(ReturnTextStr, "\s+", " ")
 
         ' Singleline lets . span line breaks, and the lazy .*? stops at the first closing tag.
         ' Each block is therefore removed on its own, without swallowing the content between two
@@ -380,21 +380,22 @@ Public Class MetadataProvider
 
         Dim intLoop As Integer = 0
 
-        For intLoop = 0 To arrStrReplace.Length - 1
-
-            ReturnTextStr = ReturnTextStr.Replace(arrStrReplace(intLoop), arrStrToReplaceWith(intLoop))
-
-        Next
-
         ' Breaks go in before tag stripping because the tags that mark them are about to vanish.
         ' These matches are case-sensitive, so "<BR>" gets no break.
         ReturnTextStr = ReturnTextStr.Replace("<br>", vbCrLf & "<br>")
         ReturnTextStr = ReturnTextStr.Replace("<br ", vbCrLf & "<br ")
         ReturnTextStr = ReturnTextStr.Replace("<p ", vbCrLf & "<p ")
+        ReturnTextStr = ReturnTextStr.Replace("<p>", vbCrLf & "<p>")
 
         ' Removes everything from each "<" to the next ">", including the br and p tags just
         ' marked.
         ReturnTextStr = Regex.Replace(ReturnTextStr, "<[^>]*>", "")
+
+        For intLoop = 0 To arrStrReplace.Length - 1
+
+            ReturnTextStr = ReturnTextStr.Replace(arrStrReplace(intLoop), arrStrToReplaceWith(intLoop))
+
+        Next
 
         'Return result
         Return ReturnTextStr
