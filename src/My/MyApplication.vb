@@ -18,7 +18,9 @@ Namespace My
             ' Shows the window and restores it from minimized before bringing it forward, so a
             ' hidden or minimized window comes back to the front.
             Me.MainForm.Visible = True
-            Me.MainForm.WindowState = FormWindowState.Normal
+            If Me.MainForm.WindowState = FormWindowState.Minimized Then
+                Me.MainForm.WindowState = FormWindowState.Normal
+            End If
             Me.MainForm.BringToFront()
             Me.MainForm.Activate()
             ' Lets pending window messages run so the window repaints before a project loads.
