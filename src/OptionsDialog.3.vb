@@ -587,18 +587,18 @@ Partial Public Class OptionsDialog
         ' the parent window is not showing on the screen)
         Me.TopLevel = True
         Dim ThisScreen As Screen = Screen.FromControl(Me)
-        ' The working-area width and height serve as the right and bottom limits. For example,
-        ' with a width of 1920, Left 1700 and Width 400: 2100 >= 1920, so Left becomes 1520.
-        If Me.Left + Me.Width >= ThisScreen.WorkingArea.Width Then 'should the form go off the right side of the screen
-            Me.Left = ThisScreen.WorkingArea.Width - Me.Width ' lets slide the form back on the screen
+        ' The working-area right and bottom edges serve as the right and bottom limits. For example,
+        ' with a right edge of 1920, Left 1700 and Width 400: 2100 >= 1920, so Left becomes 1520.
+        If Me.Left + Me.Width >= ThisScreen.WorkingArea.Right Then 'should the form go off the right side of the screen
+            Me.Left = ThisScreen.WorkingArea.Right - Me.Width ' lets slide the form back on the screen
         End If
-        If Me.Top + Me.Height >= ThisScreen.WorkingArea.Height Then 'should the form go off the bottom of the screen
-            Me.Top = ThisScreen.WorkingArea.Height - Me.Height ' lets slide the form back on the screen
+        If Me.Top + Me.Height >= ThisScreen.WorkingArea.Bottom Then 'should the form go off the bottom of the screen
+            Me.Top = ThisScreen.WorkingArea.Bottom - Me.Height ' lets slide the form back on the screen
         End If
         ' The left and top clamps run last, so a dialog larger than the working area keeps its
         ' top-left corner visible.
-        If Me.Left < 0 Then Me.Left = 0
-        If Me.Top < 0 Then Me.Top = 0
+        If Me.Left < ThisScreen.WorkingArea.Left Then Me.Left = ThisScreen.WorkingArea.Left
+        If Me.Top < ThisScreen.WorkingArea.Top Then Me.Top = ThisScreen.WorkingArea.Top
     End Sub
 
     ''' <summary>
