@@ -186,7 +186,7 @@ Public Class OverDriveMetadataProvider
     ''' Walks the listing's cover divs and turns each new title into a record. Each record gets an
     ''' ID, a cover image URL and a format ID, and is added to _MetadataRecords. Its image URL also
     ''' goes into _ImageURLs under the key "OverDrive n". Returns True if at least one record was
-    ''' added. Any exception ends the whole loop, but the records already added are kept.
+    ''' added. An entry that raises an exception is skipped and the loop moves on to the next one.
     ''' </summary>
     Private Function ParseOverDriveIDImageURL(ByVal htmlToParse As String) As Boolean
         Dim bolreturn As Boolean
@@ -217,6 +217,7 @@ Public Class OverDriveMetadataProvider
                 ' IndexOf("/ti/") + 5 starts right after the marker. For example, "/ti/" at index
                 ' 10 gives Mid start 15, which is 0-based index 14. From there 36 characters are
                 ' taken and uppercased.
+                Try
                 aNodeCollection = searchNode.Item(i).SelectNodes(".//a[@href]")
 
                 'Get OverDriveID from detail url
@@ -294,6 +295,9 @@ Public Class OverDriveMetadataProvider
                         j += 1
                     End If
                 End If
+                Catch ex As Exception
+                    ' An entry that cannot be read is skipped.
+                End Try
                 i += 1
             Loop
         Catch ex As Exception
