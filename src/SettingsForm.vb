@@ -85,10 +85,10 @@ Public Class SettingsForm
                 End If
                 SettingsLabel.Text = SettingsLabel.Text & "High Efficency"
             End If
-
-            ' Show the iTunes version
-            iTunesVersionLabel.Text = "iTunes Version:  " + iTunesEncoder.GetiTunesVersion
         End If
+
+        ' Show the iTunes version
+        iTunesVersionLabel.Text = "iTunes Version:  " + iTunesEncoder.GetiTunesVersion
 
         ' Initialize the current encoder settings information for the controls
         eSettingNumbers = iTunesEncoder.GetEncoderSettingsForControls
