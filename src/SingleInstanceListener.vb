@@ -100,6 +100,7 @@ Public Class SingleInstanceListener
             ' This blocks until a later copy connects, then reads lines until that copy closes its
             ' end and ReadLine returns Nothing.
             Me.m_ServerPipe.WaitForConnection()
+            Try
             Using sr As New System.IO.StreamReader(Me.m_ServerPipe)
                 Dim data As New Text.StringBuilder
                 Do
@@ -114,6 +115,10 @@ Public Class SingleInstanceListener
                 ' instead of on the listener thread.
                 Me.m_sync.Post(AddressOf OnStartUpNextInstanceCallback, GetArgsFromXML(data.ToString))
             End Using
+            Catch ex As Exception
+                ' A message that cannot be read or parsed is dropped, and the server waits for
+                ' the next copy.
+            End Try
         Loop While (InitServer())
     End Sub
 
