@@ -44,13 +44,14 @@ Public Class WMA_Info
             Return False
         End Try
 
+        Try
         ' read in the first GUID in the file
         If readGUID(FileGUID) Then
             If FileGUID <> hdrGUID Then
-                br.Close()
-                stream.Dispose()
                 Return False
             End If
+        Else
+            Return False
         End If
         ' skip over 
         '    int64 file size
@@ -88,9 +89,11 @@ Public Class WMA_Info
                 br.BaseStream.Position += pos
             End If
         Loop
-        br.Close()
-        stream.Dispose()
         Return IsWMAFile
+        Finally
+            br.Close()
+            stream.Dispose()
+        End Try
     End Function
 
 
