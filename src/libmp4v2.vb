@@ -325,7 +325,7 @@ Public Class libmp4v2
             Dim fsImage As System.IO.FileStream = System.IO.File.OpenRead(filename)
             ' The file is read in a single pass; CInt limits the length to what fits in an
             ' Integer.
-            Dim MyBuffer(CInt(fsImage.Length)) As Byte
+            Dim MyBuffer(CInt(fsImage.Length) - 1) As Byte
             fsImage.Read(MyBuffer, 0, fsImage.Length)
 
             'Add the byte-array to the MP4 file as the cover art
@@ -503,10 +503,10 @@ Public Class libmp4v2
                         End If
                     Else
                         ' supported brands for the output file
-                        Dim compatibleBrands() As String = {"M4A", "mp42", "isom", "3gp5"}
+                        Dim compatibleBrands() As String = {"M4A ", "mp42", "isom", "3gp5"}
                         ' no supported brand for the main brand so use one of them.
                         outFile = MP4CreateEx(dstFilename, 0, 0, _
-                          1, 0, "M4A", 0, compatibleBrands, 4)
+                          1, 0, "M4A ", 0, compatibleBrands, 4)
 
                         Application.DoEvents()
 
@@ -550,7 +550,7 @@ Public Class libmp4v2
                         ' Each pass copies one sample and then moves the progress bar.
                         For i As Integer = 1 To numSamples
                             ' get sample duration
-                            Dim sampleDuration As Int32 = libmp4v2.MP4GetSampleDuration(inFile, inTracks, i - 1)
+                            Dim sampleDuration As Int32 = libmp4v2.MP4GetSampleDuration(inFile, inTracks, i)
                             ' copy sample
                             libmp4v2.MP4CopySample(inFile, inTracks, i, outFile, outTracks, sampleDuration)
                             ' The bar advances in proportion to the fraction of samples done.
@@ -590,20 +590,20 @@ Public Class libmp4v2
 
     ''' <summary>
     ''' Rescales a time value from one timescale to another by multiplying by newTimeScale /
-    ''' oldTimeScale. The 0.5 is added before the implicit conversion back to ULong. Example:
-    ''' 1,000,000 ticks at 44100 converted to 1000 gives 22675.74 + 0.5, which becomes 22676.
+    ''' oldTimeScale. The implicit conversion back to ULong rounds to the nearest value. Example:
+    ''' 1,000,000 ticks at 44100 converted to 1000 gives 22675.74, which becomes 22676.
     ''' </summary>
     Public Shared Function MP4ConvertTime(ByVal t As ULong, ByVal oldTimeScale As UInt32, ByVal newTimeScale As UInt32) As ULong
         If oldTimeScale = 0 Then
             Dim message As String = "division by zero"
-            Return "Err"
+            Throw New System.DivideByZeroException(message)
         End If
         ' Equal timescales return t untouched and skip the Double arithmetic, which cannot hold
         ' every ULong exactly.
         If oldTimeScale = newTimeScale Then
             Return t
         End If
-        Return (CDbl(t) * newTimeScale / oldTimeScale) + 0.5
+        Return (CDbl(t) * newTimeScale / oldTimeScale)
     End Function
 
     ''' <summary>
@@ -654,14 +654,14 @@ Public Class libmp4v2
 
             'encode texts, duration, etc.
             Dim encoder As New System.Text.UTF8Encoding
-            ' Before a chapter is added, currentTime advances by the current chapterDuration. Once
-            ' one more full step would pass maxDuration, chapterDuration is set to the gap between
-            ' maxDuration and currentTime.
+            ' Once one more full step would pass maxDuration, chapterDuration is set to the gap
+            ' between maxDuration and currentTime. currentTime then advances by chapterDuration
+            ' before the chapter is added.
             Do While maxDuration > currentTime
-                currentTime += chapterDuration
                 If maxDuration < currentTime + chapterDuration Then
                     chapterDuration = maxDuration - currentTime
                 End If
+                currentTime += chapterDuration
 
                 Dim chapterTitle As String
                 ' Str reserves a leading space for the sign of a positive number, so the title

@@ -679,8 +679,7 @@ uint32_t MP4GetSampleDuration(int h, uint32_t id, uint32_t sampleId)
 {
     Track *t = trk(get(h), id);
     if (!t || !t->n) return 0;
-    if (sampleId == 0) sampleId = 1; /* as the stts walk of the original answers for id 0 */
-    return sampleId <= (uint32_t)t->n ? t->s[sampleId - 1].dur : 0;
+    return sampleId >= 1 && sampleId <= (uint32_t)t->n ? t->s[sampleId - 1].dur : 0;
 }
 int MP4CopySample(int srcH, uint32_t srcId, uint32_t sampleId, int dstH, uint32_t dstId, int64_t dur)
 {
