@@ -21,7 +21,7 @@ Public Class myDataGridView
 		' here.
 		Dim keyCode As Keys = (keyData And Keys.KeyCode)
 
-		If Me.RowCount > 0 Then
+		If Me.RowCount > 0 AndAlso CurrentCell IsNot Nothing Then
 
 			' For example, with 5 rows, Enter in row index 4, column 1 moves right to column 2,
 			' while Enter on any earlier row keeps the default behaviour.
@@ -42,7 +42,7 @@ Public Class myDataGridView
 
 		' This applies the same rule to keys handled by ProcessDataGridViewKey, so Enter behaves
 		' the same here as in ProcessDialogKey.
-		If Me.RowCount > 0 Then
+		If Me.RowCount > 0 AndAlso CurrentCell IsNot Nothing Then
 
 			If e.KeyCode = Keys.Enter And CurrentCell.ColumnIndex = 1 And CurrentCell.RowIndex = Me.Rows.Count - 1 Then
 				Return ProcessRightKey(e.KeyData)
