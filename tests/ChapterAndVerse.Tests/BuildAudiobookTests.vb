@@ -92,6 +92,8 @@ Public Class BuildAudiobookTests
         Assert.Contains("DISPOSITION:attached_pic=1", report)
         Assert.Matches("codec_tag_string=jpeg\n(.*\n)*width=300\nheight=300\n(.*\n)*nb_frames=6\n", report)
         Dim bytes = IO.File.ReadAllBytes(book)
+        Dim coverLength = 16 + CInt(New IO.FileInfo(Run(Function(f) f.MyImageFileName)).Length)
+        Assert.Equal(BitConverter.GetBytes(coverLength).Reverse(), After(bytes, "covr", 0, 4))
         Assert.Equal(params, After(bytes, "Encoding Params", 16, params.Length))
         Assert.Equal(New Byte() {0, 0, &HFA, 0}, After(bytes, "esds", 26, 4))
         ' Again onto the same name, with chapters in milliseconds: the same chapter times.

@@ -212,11 +212,15 @@ Public Class InputFilesAndChaptersTests
         Run(Sub(f) f.IntervalNumericUpDown.Value = 0.1D)
         OnChapters()
         Run(Sub(f) f.AddChapAtIntervalsButton.PerformClick())
+        Run(Sub(f)
+                f.ChaptersGridView.Rows(1).Cells(2).Value = "A ""Quoted"" Name"
+                f.UpdateChapterTrack()
+            End Sub)
         Dim before = Chapters()
         CallMember("WriteCSVFileToChaptersGridView", csv)
         Run(Sub(f) f.ClearChapButton.PerformClick())
         Dim data As New DataObject(DataFormats.FileDrop, New String() {csv})
-        CallMember("ChaptersGridView_DragDrop", Run(Function(f) f.ChaptersGridView), New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Empty(Answering("OK", Sub() CallMember("ChaptersGridView_DragDrop", Run(Function(f) f.ChaptersGridView), New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))))
         Assert.Equal(before, Chapters())
     End Sub
 

@@ -107,6 +107,17 @@ Public Class MetadataAndProjectTests
     End Sub
 
     <Fact>
+    Public Sub ProjectWithoutInputFilesOpensAsSaved()
+        Dim project = Path.Combine(Path.GetTempPath(), "cv-tests", "metadata-only.cvp")
+        Answering("No", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick()))
+        Run(Sub(f) f.NameTextBox.Text = "Only Metadata")
+        CallMember("WriteProjectXML", project)
+        Answering("No", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick()))
+        Assert.Empty(Answering("OK", Sub() CallMember("OpenProject", project)))
+        Assert.Equal("Only Metadata|Chapter and Verse - metadata-only", Run(Function(f) f.NameTextBox.Text & "|" & f.Text))
+    End Sub
+
+    <Fact>
     Public Sub InformationLogAndAutoBuildShowTheProjectsRealState()
         NewProjectWith(MakeAudio("info.m4a", 5, "-ar 48000 -ac 2 -c:a aac -b:a 96k"))
         Run(Sub(f) f.TabControlEX1.SelectTab(f.InputFilesTab))

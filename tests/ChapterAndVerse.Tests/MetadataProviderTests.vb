@@ -13,4 +13,10 @@ Public Class MetadataProviderTests
         Assert.Equal("0", provider.GetMetadataRecords(1)("Relevancy"))
     End Sub
 
+    <Fact>
+    Public Sub HTMLToTextCollapsesWhitespaceBreaksParagraphsAndKeepsEscapedBrackets()
+        Dim provider As New ChapterAndVerse.MetadataProvider()
+        Assert.Equal(vbCrLf & "Science Fiction " & vbCrLf & "1 < 2 > 0", provider.HTMLToText("<p>Science" & vbLf & vbTab & " Fiction</p>" & vbLf & "<p>1 &lt; 2 &gt; 0</p>"))
+    End Sub
+
 End Class
