@@ -58,7 +58,7 @@ Partial Public Class MainForm
         Dim ErrorEntries() As String
         ' Despite its name, this collects files that are rejected. They feed the "File Error
         ' Summary" dialog and never reach FilesOK or any conversion list.
-        Dim ValidAudioFiles As New ArrayList
+        Dim RejectedAudioFiles As New ArrayList
         Dim FilesToAAC As New ArrayList
         Dim FilesWithEncodingMismatch As New ArrayList
         Dim FilesOK As New ArrayList
@@ -138,9 +138,9 @@ Partial Public Class MainForm
 
             ' Any error above sends the file to the rejected list and skips every encoding check.
             ' A file with several errors has one ErrorList row per error but appears once in
-            ' ValidAudioFiles.
+            ' RejectedAudioFiles.
             If ConvertFlag Then
-                ValidAudioFiles.Add(FileInfo)
+                RejectedAudioFiles.Add(FileInfo)
             Else    ''All files are checked to see if they open in MP4V2
                 If FileInfo.OpenByMP4V2 = False Then
                     ' VB's And binds tighter than Or, so this is (not AAC And not HE-AAC And not
@@ -152,7 +152,7 @@ Partial Public Class MainForm
                         ' enters FilesToAAC.
                         If FileInfo.AudioFormat = "AU" Then
                             ErrorEntries = New String() {"", FileInfo.FileName, "AU Audio Type Not Supported"}
-                            ValidAudioFiles.Add(FileInfo)
+                            RejectedAudioFiles.Add(FileInfo)
                             ErrorList.Add(ErrorEntries)
                         Else
                             ErrorEntries = New String() {"", FileInfo.FileName, "Not AAC Encoded - " & FileInfo.AudioFormat & " Audio"}
@@ -168,14 +168,14 @@ Partial Public Class MainForm
                                     ErrorSummaryList.Add(ErrorEntries)
                                 End If
                             Else
-                                ValidAudioFiles.Add(FileInfo)
+                                RejectedAudioFiles.Add(FileInfo)
                                 ErrorList.Add(ErrorEntries)
                             End If
                         End If
                     Else
                         ' This covers an AAC-encoded file that MP4V2 cannot open and WMA cannot
                         ' open. Since it cannot be re-read for its AAC properties, it is rejected.
-                        ValidAudioFiles.Add(FileInfo)
+                        RejectedAudioFiles.Add(FileInfo)
                         ErrorEntries = New String() {"", FileInfo.FileName, "Cannot Be Opened By MP4V2"}
                         ErrorList.Add(ErrorEntries)
                     End If
@@ -194,7 +194,7 @@ Partial Public Class MainForm
                                 ErrorSummaryList.Add(ErrorEntries)
                             End If
                         Else
-                            ValidAudioFiles.Add(FileInfo)
+                            RejectedAudioFiles.Add(FileInfo)
                             ErrorList.Add(ErrorEntries)
                         End If
                     Else    ''ConvertFlag is False on this branch - audio encoding is AAC
@@ -256,7 +256,7 @@ Partial Public Class MainForm
                                     ErrorSummaryList.Add(ErrorEntries)
                                 Else
                                     ErrorEntries = New String() {"", FileInfo.FileName, "AAC Encoding Does Not Match Other Files"}
-                                    ValidAudioFiles.Add(FileInfo)
+                                    RejectedAudioFiles.Add(FileInfo)
                                     ErrorList.Add(ErrorEntries)
                                 End If
                             End If
@@ -270,7 +270,7 @@ Partial Public Class MainForm
         Dim MsgBoxString As String = ""
         ' The first dialog appears only when at least one file was rejected. It is informational:
         ' its result is ignored, and the rejected files are simply not added.
-        If ValidAudioFiles.Count <> 0 Then
+        If RejectedAudioFiles.Count <> 0 Then
             ' SummaryForm serves both dialogs, so its title, buttons, cancel button, grid header
             ' and rows are reset each time before it is shown.
             With SummaryForm
@@ -282,10 +282,10 @@ Partial Public Class MainForm
                 .CancelButton = .CenterButton
             End With
 
-            MsgBoxString = "The " & ValidAudioFiles.Count & " files listed below were not recognized as a valid audio files." & vbNewLine
+            MsgBoxString = "The " & RejectedAudioFiles.Count & " files listed below were not recognized as a valid audio files." & vbNewLine
             ' The error count can exceed the file count because one rejected file can carry
             ' several error rows.
-            MsgBoxString = MsgBoxString & "A total of " & (ErrorList.Count) & " errors were found in " & ValidAudioFiles.Count & " files.  "
+            MsgBoxString = MsgBoxString & "A total of " & (ErrorList.Count) & " errors were found in " & RejectedAudioFiles.Count & " files.  "
             MsgBoxString = MsgBoxString & "Files with more than one error will be listed more than once." & vbNewLine
             MsgBoxString = MsgBoxString & vbNewLine
             MsgBoxString = MsgBoxString & vbNewLine
