@@ -438,8 +438,8 @@ Partial Public Class MainForm
         End If
         OutputLines &= "End of OptimizeMP4 Output" & vbCrLf
         OutputLines &= "============================================================" & vbCrLf
-        Dim MyOutputDir As String = ""
-        SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, MyOutputDir)
+        Dim DummyString As String = ""
+        SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
     End Sub
 
     ''' <summary>

@@ -16,7 +16,7 @@ Partial Public Class MainForm
     ''' so other exceptions reach the caller.
     ''' </summary>
     Private Function WriteMP4URLTrack() As Boolean
-        Dim MyOutputDir As String = ""
+        Dim DummyString As String = ""
         Dim iRet As Integer
         Dim iCurAudioTrackId As UInt32
         Dim iDuration As UInt64
@@ -46,14 +46,14 @@ Partial Public Class MainForm
                 OutputLines &= "URL Success:  No Input files were specificed" & vbCrLf
                 OutputLines &= "End of WriteMP4URLTrack Output" & vbCrLf
                 OutputLines &= "============================================================" & vbCrLf
-                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, MyOutputDir)
+                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
                 Exit Function
             End If
             If ChaptersGridView.Rows.Count = 0 Then
                 OutputLines &= "URL Success:  No URLs were specificed" & vbCrLf
                 OutputLines &= "End of WriteMP4URLTrack Output" & vbCrLf
                 OutputLines &= "============================================================" & vbCrLf
-                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, MyOutputDir)
+                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
                 Exit Function
             End If
             If File.Exists(MyOutputFileName) Then
@@ -147,7 +147,7 @@ Partial Public Class MainForm
             End If
             OutputLines &= "End of WriteMP4URLTrack Output" & vbCrLf
             OutputLines &= "============================================================" & vbCrLf
-            SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, MyOutputDir)
+            SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
             AxQTControl1.URL = ""
         Catch ex As COMException
             ' A COM failure is reported as its hex error code in the status bar, and the function

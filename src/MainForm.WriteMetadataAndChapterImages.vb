@@ -203,7 +203,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function WriteMP4ChapterImageTrack() As Boolean
 
-        Dim LookForBitmapGraphicsExts As String = ""
+        Dim DummyString As String = ""
         Dim FileInfoPtr As Integer
 
         Try
@@ -224,7 +224,7 @@ Partial Public Class MainForm
                 OutputLines = OutputLines & "Chapter Image Success:  No Input files were specificed" & vbCrLf
                 OutputLines = OutputLines & "End of WriteMP4ChapterImageTrack Output" & vbCrLf
                 OutputLines = OutputLines & "============================================================" & vbCrLf
-                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, LookForBitmapGraphicsExts)
+                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
                 Exit Try
             End If
 
@@ -232,7 +232,7 @@ Partial Public Class MainForm
                 OutputLines = OutputLines & "Chapter Image Success:  No Chapters were specificed" & vbCrLf
                 OutputLines = OutputLines & "End of WriteMP4ChapterImageTrack Output" & vbCrLf
                 OutputLines = OutputLines & "============================================================" & vbCrLf
-                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, LookForBitmapGraphicsExts)
+                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
                 Exit Try
             End If
 
@@ -378,7 +378,7 @@ Partial Public Class MainForm
             OutputLines = OutputLines & "End of WriteMP4ChapterImageTrack Output" & vbCrLf
             OutputLines = OutputLines & "============================================================" & vbCrLf
 
-            SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, LookForBitmapGraphicsExts)
+            SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
             ' The URL is cleared only on this normal path, after the log is saved. The early exits
             ' and the error handler leave it as it was.
             AxQTControl1.URL = ""
@@ -400,7 +400,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Function WriteMP4ChapterImageTrackBackground() As Boolean
 
-        Dim LookForBitmapGraphicsExts As String = ""
+        Dim DummyString As String = ""
 
         Try
             WriteMP4ChapterImageTrackBackground = False
@@ -415,7 +415,7 @@ Partial Public Class MainForm
                 OutputLines = OutputLines & "Chapter Image Success:  No Input files were specificed" & vbCrLf
                 OutputLines = OutputLines & "End of WriteMP4ChapterImageTrack Output" & vbCrLf
                 OutputLines = OutputLines & "============================================================" & vbCrLf
-                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, LookForBitmapGraphicsExts)
+                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
                 Exit Try
             End If
 
@@ -423,7 +423,7 @@ Partial Public Class MainForm
                 OutputLines = OutputLines & "Chapter Image Success:  No Chapters were specificed" & vbCrLf
                 OutputLines = OutputLines & "End of WriteMP4ChapterImageTrack Output" & vbCrLf
                 OutputLines = OutputLines & "============================================================" & vbCrLf
-                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, LookForBitmapGraphicsExts)
+                SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
                 Exit Try
             End If
 
@@ -458,7 +458,7 @@ Partial Public Class MainForm
             OutputLines = OutputLines & "End of WriteMP4ChapterImageTrack Output" & vbCrLf
             OutputLines = OutputLines & "============================================================" & vbCrLf
 
-            SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, LookForBitmapGraphicsExts)
+            SaveTextToFile(OutputLines, MyTempDir & "CandV.log", True, DummyString)
             AxQTControl1.URL = ""
 
         Catch ex As System.Runtime.InteropServices.COMException
