@@ -263,10 +263,10 @@ Partial Public Class MainForm
 
             Dim TotalNumberOfSamples As Long
             TotalNumberOfSamples = 0
-            ' Sums column 3 of every input row, the fourth value of each row added above; the
+            ' Sums the audio length column of every input row, the fourth value of each row added above; the
             ' total is in AudioTrackTimescale units until the rescale below.
             For Each Row In InputFilesGridView.Rows
-                TotalNumberOfSamples = TotalNumberOfSamples + Row.Cells(3).Value
+                TotalNumberOfSamples = TotalNumberOfSamples + Row.Cells(IFDGVAudioLengthIndex).Value
             Next
             Dim AudioSampleRate As Integer
             If InputFilesGridView.RowCount > 0 Then
@@ -277,10 +277,10 @@ Partial Public Class MainForm
                     TotalNumberOfSamples = ConvertTimescaleLength(TotalNumberOfSamples, AudioTrackTimescale, AudioSampleRate)
                 End If
             End If
-            ' 2147483647 is the largest 32-bit signed value. At 44100 samples per second that is
-            ' about 48,696 seconds, roughly 13.5 hours, so a longer total at that rate ends in
-            ' this branch.
-            If TotalNumberOfSamples > 2147483647 Then
+            ' Int32.MaxValue, 2147483647, is the largest 32-bit signed value. At 44100 samples per
+            ' second that is about 48,696 seconds, roughly 13.5 hours, so a longer total at that
+            ' rate ends in this branch.
+            If TotalNumberOfSamples > Int32.MaxValue Then
                 Dim MessageTemplate As String
                 StatusBarLabel.Text = "Error: Maximum Audio Duration Exceeded"
                 Application.DoEvents()
@@ -407,7 +407,7 @@ Partial Public Class MainForm
                     For Each selectedRow As DataGridViewRow In InputFilesGridView.Rows
                         ' Column 0 holds the 1-based position shown to the user, so it is
                         ' rewritten from each remaining row's index after removals leave gaps.
-                        selectedRow.Cells(0).Value = selectedRow.Index + 1
+                        selectedRow.Cells(IFDGVFileNumIndex).Value = selectedRow.Index + 1
                     Next
                     'Populate Chapters from the InputFilesGridView
                     PopulateChaptersFromGridView()
@@ -683,7 +683,7 @@ Partial Public Class MainForm
                 ' Sorted so the smallest moved index becomes the current cell before all moved
                 ' rows are reselected.
                 UpdatedSelectedRows.Sort()
-                InputFilesGridView.CurrentCell = InputFilesGridView.Rows(UpdatedSelectedRows.Item(0)).Cells(0)
+                InputFilesGridView.CurrentCell = InputFilesGridView.Rows(UpdatedSelectedRows.Item(0)).Cells(IFDGVFileNumIndex)
                 For r As Integer = 0 To UpdatedSelectedRows.Count - 1
                     InputFilesGridView.Rows(UpdatedSelectedRows.Item(r)).Selected = True
                 Next

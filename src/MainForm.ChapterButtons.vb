@@ -72,7 +72,7 @@ Partial Public Class MainForm
                 Index = IndexO.Index + 1
 
                 ' startTime is in MoviesTimescale units and holds the sum of all earlier rows'
-                ' Cells(2) lengths. For example, lengths of 3000 and 4500 at a timescale of 600
+                ' length cells. For example, lengths of 3000 and 4500 at a timescale of 600
                 ' give starts of 0 and 3000, which is 5 seconds.
                 TimeCode = GetTimeCodeFromLength(startTime, MoviesTimescale)
 
@@ -80,20 +80,20 @@ Partial Public Class MainForm
                 If InputFilePrefixComboBox.Text = "<Filename>" Then
 
                     'The Chapter Name is the name of the file
-                    ChapterName = Path.GetFileNameWithoutExtension(IndexO.Cells(1).Value)
+                    ChapterName = Path.GetFileNameWithoutExtension(IndexO.Cells(IFDGVFileNameIndex).Value)
                 ElseIf InputFilePrefixComboBox.Text = "<Filename #>" Then
 
                     'The Chapter Name is the name of the file
 
-                    ChapterName = (Path.GetFileNameWithoutExtension(IndexO.Cells(1).Value)) & " " & Format(Index, FormattedIndex)
+                    ChapterName = (Path.GetFileNameWithoutExtension(IndexO.Cells(IFDGVFileNameIndex).Value)) & " " & Format(Index, FormattedIndex)
 
                 ElseIf InputFilePrefixComboBox.Text = CStr("<Metadata Title>") Then
-                    ' The title is read from the file named in Cells(1), the same path the
+                    ' The title is read from the file named in the row, the same path the
                     ' filename branches use.
-                    ChapterName = GetMetaName(IndexO.Cells(1).Value)
+                    ChapterName = GetMetaName(IndexO.Cells(IFDGVFileNameIndex).Value)
                 ElseIf InputFilePrefixComboBox.Text = CStr("<Metadata Title #>") Then
                     ' This name gets the same padded number suffix as the "<Filename #>" branch.
-                    ChapterName = GetMetaName(IndexO.Cells(1).Value) & " " & Format(Index, FormattedIndex)
+                    ChapterName = GetMetaName(IndexO.Cells(IFDGVFileNameIndex).Value) & " " & Format(Index, FormattedIndex)
                 Else 'The Chapter name does not depend upon the File name or metadata title.
                     'As such, it applies generically to every File specified in the Input File
                     'listing.
@@ -110,7 +110,7 @@ Partial Public Class MainForm
                 PlayerChapterListComboBox.Items.Add(ChapterName)
 
                 'Compute running total of time covered
-                startTime += IndexO.Cells(2).Value
+                startTime += IndexO.Cells(IFDGVLengthIndex).Value
 
             Next
 
@@ -141,7 +141,7 @@ Partial Public Class MainForm
 
             ' The loop above added at least one row, because an empty input grid already returned,
             ' so row 0 exists here. Selecting its time cell puts focus on the first chapter.
-            ChaptersGridView.Rows.Item(0).Cells(1).Selected = True
+            ChaptersGridView.Rows.Item(0).Cells(CDGVStartTimeIndex).Selected = True
 
         Catch ex As COMException
 
@@ -239,7 +239,7 @@ Partial Public Class MainForm
                         For Each gridRow In ChaptersGridView.Rows
                             ' Duplicate detection compares formatted timecode strings with column
                             ' 1, so two times only match when their text is identical.
-                            If GetTimeCodeFromLength(ElapsedTime, MoviesTimescale) = gridRow.Cells(1).Value Then
+                            If GetTimeCodeFromLength(ElapsedTime, MoviesTimescale) = gridRow.Cells(CDGVStartTimeIndex).Value Then
                                 'The chapter currently exists
                                 IntervalChapterExists = True
                             End If
@@ -342,9 +342,9 @@ Partial Public Class MainForm
 
         RowIndex = ChaptersGridView.Rows.Add(ValuesArray)
 
-        If ChapterText = String.Empty Then ChaptersGridView.Rows.Item(RowIndex).Cells(2).ErrorText = "Chapter Name must not be empty."
+        If ChapterText = String.Empty Then ChaptersGridView.Rows.Item(RowIndex).Cells(CDGVChapterNameIndex).ErrorText = "Chapter Name must not be empty."
 
-        If Not ValidateTimeString(ChapterTimeCode) Then ChaptersGridView.Rows.Item(RowIndex).Cells(1).ErrorText = "Format [HH:MM:SS:FFF], FFF must be between 0 and 999"
+        If Not ValidateTimeString(ChapterTimeCode) Then ChaptersGridView.Rows.Item(RowIndex).Cells(CDGVStartTimeIndex).ErrorText = "Format [HH:MM:SS:FFF], FFF must be between 0 and 999"
 
         ' The colour is picked from the type value read back from the added row, not from the
         ' parameter.
@@ -507,11 +507,11 @@ Partial Public Class MainForm
             For Each selrow In selrows
 
                 'Test for start chapter
-                If selrow.Cells(1).Value = "00:00:00.000" Then
+                If selrow.Cells(CDGVStartTimeIndex).Value = "00:00:00.000" Then
 
                     ' Or does not short-circuit, but both sides are plain reads, so nothing
                     ' depends on which one runs first.
-                    If selrow.Cells(1).ErrorText.Contains("Duplicate") Or ChaptersGridView.RowCount = 1 Then
+                    If selrow.Cells(CDGVStartTimeIndex).ErrorText.Contains("Duplicate") Or ChaptersGridView.RowCount = 1 Then
 
                         ChaptersGridView.Rows.RemoveAt(selrow.Index)
 

@@ -434,7 +434,7 @@ Partial Public Class MainForm
             ChaptersGridView.MultiSelect = True
             ' This reads CurrentCell.RowIndex, so it needs a current cell to exist whenever the
             ' grid has rows.
-            ChaptersGridView.CurrentCell = ChaptersGridView.Rows(ChaptersGridView.CurrentCell.RowIndex).Cells(1)
+            ChaptersGridView.CurrentCell = ChaptersGridView.Rows(ChaptersGridView.CurrentCell.RowIndex).Cells(CDGVStartTimeIndex)
             ChaptersGridView.Rows(ChaptersGridView.CurrentCell.RowIndex).Selected = True
             For Each MyRow In ChaptersGridView.SelectedRows
                 SetChapterImage(MyRow.Index)

@@ -291,21 +291,21 @@ Partial Public Class MainForm
                                 FilenameString = ThisChapterRow.Cells(CDGVSpecialPrefixIndex).Value
                             End If
 
-                            ' Cells(1) of the row is passed to GetFilenameForTime. With True its
+                            ' The row's start time is passed to GetFilenameForTime. With True its
                             ' result is used directly as the name; with False its result is handed
                             ' to GetMetaName to get the title.
                             If FilenameString = "<Filename #>" Then
 
                                 'replace chapter name with file name
                                 LastChapterNumberPart = _
-                                    GetFilenameForTime(ThisChapterRow.Cells(1).Value, True)
+                                    GetFilenameForTime(ThisChapterRow.Cells(CDGVStartTimeIndex).Value, True)
 
                             ElseIf FilenameString = "<Metadata Title #>" Then
 
                                 'use metadata retrieved from the file at this time
                                 LastChapterNumberPart = _
                                     GetMetaName( _
-                                      GetFilenameForTime(ThisChapterRow.Cells(1).Value, False))
+                                      GetFilenameForTime(ThisChapterRow.Cells(CDGVStartTimeIndex).Value, False))
 
                             Else
                                 'enter the stated name followed by line item number
@@ -491,14 +491,14 @@ Partial Public Class MainForm
 
                                 'replace chapter name with file name
                                 LastChapterNumberPart = _
-                                    GetFilenameForTime(ThisChapterRow.Cells(1).Value, True)
+                                    GetFilenameForTime(ThisChapterRow.Cells(CDGVStartTimeIndex).Value, True)
 
                             ElseIf FilenameString = "<Metadata Title #>" Then
 
                                 'use metadata retrieved from the file at this time
                                 LastChapterNumberPart = _
                                     GetMetaName( _
-                                        GetFilenameForTime(ThisChapterRow.Cells(1).Value, False))
+                                        GetFilenameForTime(ThisChapterRow.Cells(CDGVStartTimeIndex).Value, False))
 
                             Else
                                 'enter the stated name followed by line item number
@@ -661,14 +661,14 @@ Partial Public Class MainForm
 
                                 'replace chapter name with file name
                                 LastChapterNumberPart = _
-                                    GetFilenameForTime(ThisChapterRow.Cells(1).Value, True)
+                                    GetFilenameForTime(ThisChapterRow.Cells(CDGVStartTimeIndex).Value, True)
 
                             ElseIf FilenameString = "<Metadata Title #>" Then
 
                                 'use metadata retrieved from the file at this time
                                 LastChapterNumberPart = _
                                     GetMetaName( _
-                                        GetFilenameForTime(ThisChapterRow.Cells(1).Value, False))
+                                        GetFilenameForTime(ThisChapterRow.Cells(CDGVStartTimeIndex).Value, False))
 
                             Else
                                 'enter the stated name followed by line item number

@@ -146,7 +146,7 @@ Partial Public Class MainForm
             AxQTControl1.URL = ""
             ' Column 1 of the row holds the file path; only row 0 is read because this path runs
             ' when the grid holds exactly one file.
-            AxQTControl1.URL = CStr(InputFilesGridView.Rows(0).Cells(1).Value)
+            AxQTControl1.URL = CStr(InputFilesGridView.Rows(0).Cells(IFDGVFileNameIndex).Value)
             mP = AxQTControl1.Movie
             chapterCount = 0
 
@@ -193,7 +193,7 @@ Partial Public Class MainForm
                 End With
             End If
 
-            fileName = CStr(InputFilesGridView.Rows(0).Cells(1).Value)
+            fileName = CStr(InputFilesGridView.Rows(0).Cells(IFDGVFileNameIndex).Value)
             ' A returned handle of 0 means the file could not be opened, and all libmp4v2 work
             ' below is skipped.
             mP4 = libmp4v2.MP4Read(fileName, 0)
@@ -241,7 +241,7 @@ Partial Public Class MainForm
                     ' chapter; chapterCount here is still the QuickTime count from above, which
                     ' stays 0 when extraction was off or no movie loaded.
                     If chapterImageCount = chapterCount Then
-                        moviePath = CStr(InputFilesGridView.Rows(0).Cells(1).Value)
+                        moviePath = CStr(InputFilesGridView.Rows(0).Cells(IFDGVFileNameIndex).Value)
                         outputPath = ""
                         imageFile = ""
                         saveImages = False
@@ -403,7 +403,7 @@ Partial Public Class MainForm
                 AxQTControl1.URL = ""
                 ' Each row's file is loaded in turn into the same control, so only one movie is
                 ' open at a time.
-                AxQTControl1.URL = theRow.Cells(1).Value
+                AxQTControl1.URL = theRow.Cells(IFDGVFileNameIndex).Value
                 qT = AxQTControl1.Movie
                 chapterCount = 0
 
@@ -517,13 +517,13 @@ Partial Public Class MainForm
                         timestamp = GetTimeCodeFromLength(position, MoviesTimescale)
 
                         If InputFilePrefixComboBox.Text = "<Filename>" Then
-                            chapterTitle = Path.GetFileNameWithoutExtension(theRow.Cells(1).Value)
+                            chapterTitle = Path.GetFileNameWithoutExtension(theRow.Cells(IFDGVFileNameIndex).Value)
                         ElseIf InputFilePrefixComboBox.Text = "<Filename #>" Then
-                            chapterTitle = Path.GetFileNameWithoutExtension(theRow.Cells(1).Value) & " " & Format(theRow.Index + 1, prefixIndex)
+                            chapterTitle = Path.GetFileNameWithoutExtension(theRow.Cells(IFDGVFileNameIndex).Value) & " " & Format(theRow.Index + 1, prefixIndex)
                         ElseIf InputFilePrefixComboBox.Text = "<Metadata Title>" Then
-                            chapterTitle = GetMetaName(theRow.Cells(1).Value)
+                            chapterTitle = GetMetaName(theRow.Cells(IFDGVFileNameIndex).Value)
                         ElseIf InputFilePrefixComboBox.Text = "<Metadata Title #>" Then
-                            chapterTitle = GetMetaName(theRow.Cells(1).Value) & " " & Format(theRow.Index + 1, prefixIndex)
+                            chapterTitle = GetMetaName(theRow.Cells(IFDGVFileNameIndex).Value) & " " & Format(theRow.Index + 1, prefixIndex)
                         Else
                             ' Any text other than the four special entries is used as a prefix
                             ' followed by the one-based row number: "Part" on the fifth of twelve
@@ -541,7 +541,7 @@ Partial Public Class MainForm
 
                 ' The offset grows for every row, even when its movie failed to load and added no
                 ' chapter, so later chapters keep their place in time.
-                position += theRow.Cells(2).Value
+                position += theRow.Cells(IFDGVLengthIndex).Value
             Next theRow
 
             TotalMovieLength = position
@@ -566,7 +566,7 @@ Partial Public Class MainForm
 
             ' Selecting the first title cell leaves the first chapter ready for editing.
             If ChaptersGridView.Rows.Count > 0 Then
-                ChaptersGridView.Rows(0).Cells(1).Selected = True
+                ChaptersGridView.Rows(0).Cells(CDGVStartTimeIndex).Selected = True
             End If
         Catch ex As System.Runtime.InteropServices.COMException
             StatusStrip1.Text = "Error : " & Hex(ex.ErrorCode)

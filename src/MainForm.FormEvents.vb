@@ -542,19 +542,19 @@ Partial Public Class MainForm
                 targetBitmap.Dispose()
                 graphicsObj.Dispose()
 
-                InputFilesGridView.Columns(0).DefaultCellStyle.BackColor = NewDefaultColor
-                InputFilesGridView.Columns(1).DefaultCellStyle.BackColor = NewDefaultColor
+                InputFilesGridView.Columns(IFDGVFileNumIndex).DefaultCellStyle.BackColor = NewDefaultColor
+                InputFilesGridView.Columns(IFDGVFileNameIndex).DefaultCellStyle.BackColor = NewDefaultColor
 
-                ChaptersGridView.Columns(0).DefaultCellStyle.BackColor = NewDefaultColor
+                ChaptersGridView.Columns(CDGVNumberIndex).DefaultCellStyle.BackColor = NewDefaultColor
             Else
-                InputFilesGridView.Columns(0).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
-                InputFilesGridView.Columns(1).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
-                ChaptersGridView.Columns(0).DefaultCellStyle.BackColor = ChaptersGridView.ColumnHeadersDefaultCellStyle.BackColor
+                InputFilesGridView.Columns(IFDGVFileNumIndex).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
+                InputFilesGridView.Columns(IFDGVFileNameIndex).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
+                ChaptersGridView.Columns(CDGVNumberIndex).DefaultCellStyle.BackColor = ChaptersGridView.ColumnHeadersDefaultCellStyle.BackColor
             End If
         Else
-            InputFilesGridView.Columns(0).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
-            InputFilesGridView.Columns(1).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
-            ChaptersGridView.Columns(0).DefaultCellStyle.BackColor = ChaptersGridView.ColumnHeadersDefaultCellStyle.BackColor
+            InputFilesGridView.Columns(IFDGVFileNumIndex).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
+            InputFilesGridView.Columns(IFDGVFileNameIndex).DefaultCellStyle.BackColor = InputFilesGridView.ColumnHeadersDefaultCellStyle.BackColor
+            ChaptersGridView.Columns(CDGVNumberIndex).DefaultCellStyle.BackColor = ChaptersGridView.ColumnHeadersDefaultCellStyle.BackColor
         End If
 
         ' DoEvents is called twice so pending messages, including the repaints caused by the

@@ -114,7 +114,7 @@ Partial Public Class MainForm
 		If e.Button = Windows.Forms.MouseButtons.Right Then
 			' A RowIndex of -1 is the header row, which gets no context menu.
 			If InputFilesGridView.RowCount > 0 And e.RowIndex >= 0 Then
-				InputFilesGridView.Rows(e.RowIndex).Cells(0).Selected = True
+				InputFilesGridView.Rows(e.RowIndex).Cells(IFDGVFileNumIndex).Selected = True
 				InputFilesGridView.Rows(e.RowIndex).Selected = True
 				' Cursor.Position is in screen coordinates, so it is converted to grid client
 				' coordinates before the menu is shown relative to the grid.
@@ -273,7 +273,7 @@ Partial Public Class MainForm
 			MyRow.Cells(IFDGVFileNumIndex).Value = (MyRow.Index + 1)
 		Next
 		ProjectDirty = True
-		InputFilesGridView.Rows(0).Cells(0).Selected = True
+		InputFilesGridView.Rows(0).Cells(IFDGVFileNumIndex).Selected = True
 		InputFilesGridView.Rows(0).Selected = True
 	End Sub
 

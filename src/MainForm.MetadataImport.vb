@@ -470,7 +470,7 @@ Partial Public Class MainForm
         If AutoBuildInProcess = True Then Exit Sub
         If InputFilesGridView.RowCount > 0 Then
             ClearMetadata()
-            GetAnnotations(InputFilesGridView.CurrentRow.Cells(1).Value)
+            GetAnnotations(InputFilesGridView.CurrentRow.Cells(IFDGVFileNameIndex).Value)
             TabControlEX1.SelectTab(MetadataTab)
         Else
             MessageBoxEx.MyMsgBox("No Files Found", MsgBoxStyle.Information, "Import Metadata")

@@ -438,7 +438,7 @@ Partial Public Class MainForm
                         AudioSampleRate = MyQTT.AudioSampleRate
                         ' The sample count is looked up from grid column 1 of the current row, not
                         ' from the column at IFDGVFileNameIndex.
-                        AudioSamples = GetTrackNumberOfSamplesFromFile(InputFilesGridView.CurrentRow.Cells(1).Value, MyQTT.UniqueID)
+                        AudioSamples = GetTrackNumberOfSamplesFromFile(InputFilesGridView.CurrentRow.Cells(IFDGVFileNameIndex).Value, MyQTT.UniqueID)
                         DataRate = MyQTT.DataRate
                         MyTrackHandle = QTMLClient.GetMovieTrack(AxQTControl1._MovieHandle, MyQTT.UniqueID)
                         hFile = 0

@@ -137,7 +137,7 @@ Partial Public Class MainForm
                 ' The current cell moves to the lowest changed row before the rows are selected.
                 ' ChangedRowList always has at least one entry here because at least one row was
                 ' selected.
-                InputFilesGridView.CurrentCell = InputFilesGridView.Rows(ChangedRowList(0)).Cells(0)
+                InputFilesGridView.CurrentCell = InputFilesGridView.Rows(ChangedRowList(0)).Cells(IFDGVFileNumIndex)
                 For c = 0 To ChangedRowList.Count - 1
                     InputFilesGridView.Rows(ChangedRowList(c)).Selected = True
                 Next

@@ -278,8 +278,8 @@ Partial Public Class MainForm
 
                 ' Chapter columns are locked so the grid cannot be edited while the chapter file
                 ' is read and the book is rebuilt.
-                Me.ChaptersGridView.Columns(1).ReadOnly = True
-                Me.ChaptersGridView.Columns(2).ReadOnly = True
+                Me.ChaptersGridView.Columns(CDGVStartTimeIndex).ReadOnly = True
+                Me.ChaptersGridView.Columns(CDGVChapterNameIndex).ReadOnly = True
 
                 ' The order matters. The chapter text is taken from the grid first, BuildAudiobook
                 ' then creates the new movie, and only after that can AddChapters paste into it;
