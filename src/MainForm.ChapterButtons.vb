@@ -87,11 +87,11 @@ Partial Public Class MainForm
 
                     ChapterName = (Path.GetFileNameWithoutExtension(IndexO.Cells(IFDGVFileNameIndex).Value)) & " " & Format(Index, FormattedIndex)
 
-                ElseIf InputFilePrefixComboBox.Text = CStr("<Metadata Title>") Then
+                ElseIf InputFilePrefixComboBox.Text = "<Metadata Title>" Then
                     ' The title is read from the file named in the row, the same path the
                     ' filename branches use.
                     ChapterName = GetMetaName(IndexO.Cells(IFDGVFileNameIndex).Value)
-                ElseIf InputFilePrefixComboBox.Text = CStr("<Metadata Title #>") Then
+                ElseIf InputFilePrefixComboBox.Text = "<Metadata Title #>" Then
                     ' This name gets the same padded number suffix as the "<Filename #>" branch.
                     ChapterName = GetMetaName(IndexO.Cells(IFDGVFileNameIndex).Value) & " " & Format(Index, FormattedIndex)
                 Else 'The Chapter name does not depend upon the File name or metadata title.
@@ -334,7 +334,7 @@ Partial Public Class MainForm
         Else
             ' When the time is invalid, both the time and the sequence are stored blank, and the
             ' error text below marks the time cell.
-            ValuesArray = {RowNum, CStr(""), ChapterText, ChapterType, CStr(""), ChapterSetValue, ChapterSpecialPrefix}
+            ValuesArray = {RowNum, "", ChapterText, ChapterType, "", ChapterSetValue, ChapterSpecialPrefix}
         End If
 
         ' Cells in the image column that hold no value draw nothing.

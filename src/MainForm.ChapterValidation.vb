@@ -247,7 +247,7 @@ Partial Public Class MainForm
                 ' The error is removed only if the now-final value is well formed and not beyond
                 ' TotalMovieDuration. The full duplicate rescan then runs whether or not it was
                 ' removed.
-                If ValidateTimeString(CStr(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)) AndAlso (GetNumbersOutOfString(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString.ToString) <= GetNumbersOutOfString(Me.TotalMovieDuration)) Then
+                If ValidateTimeString(CStr(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)) AndAlso (GetNumbersOutOfString(ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString) <= GetNumbersOutOfString(Me.TotalMovieDuration)) Then
                     ChaptersGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = String.Empty
                 End If
                 CheckForDuplicateChapters()

@@ -460,7 +460,7 @@ Partial Public Class MainForm
                                         ' Accepted chapters get type "I" and a running number that
                                         ' counts only accepted entries. Rejected pairs do not
                                         ' advance MyCount.
-                                        AddChapterToGridView(MyString, CheckString, "I", CStr(MyCount).ToString, False, "", "")
+                                        AddChapterToGridView(MyString, CheckString, "I", CStr(MyCount), False, "", "")
                                         MyCount += 1
                                     Else
                                         If ValidChapterTimeException = False Then
