@@ -274,77 +274,77 @@ Public Class AudibleMetadataProvider
                     DesiredCounter <= MaxMetadataRecordReturns
 
                 Try
-                ParsedRecord = False
-                ImageNode = ImageNodeCollection(ResultCounter).SelectSingleNode( _
-                    ".//div[starts-with(@class,'adbl-prod-image-sample-cont')]")
+                    ParsedRecord = False
+                    ImageNode = ImageNodeCollection(ResultCounter).SelectSingleNode( _
+                        ".//div[starts-with(@class,'adbl-prod-image-sample-cont')]")
 
-                ' parse the large thumbnail
-                If ImageNode IsNot Nothing Then
+                    ' parse the large thumbnail
+                    If ImageNode IsNot Nothing Then
 
-                    SearchResultNode = ImageNode.SelectSingleNode(".//a[@href]")
-                    If SearchResultNode IsNot Nothing Then
+                        SearchResultNode = ImageNode.SelectSingleNode(".//a[@href]")
+                        If SearchResultNode IsNot Nothing Then
 
-                        ' The ASIN is taken as the ten characters just before "/ref=a" in the
-                        ' link. Pos is zero-based and Mid is one-based, so starting at Pos - 9
-                        ' starts at zero-based Pos - 10. For example, with
-                        ' "/pd/X/ABCDEFGHIJ/ref=a_s", Pos is 16 and Mid(…, 7, 10) gives
-                        ' "ABCDEFGHIJ". If "/ref=a" is absent, Pos is -1, Mid throws, and only
-                        ' this result item is skipped.
-                        Dim Pos As Integer = SearchResultNode.Attributes.Item("href").Value.ToString.IndexOf("/ref=a")
-                        ParsedDetailBookASIN = SearchResultNode.Attributes.Item("href").Value.ToString()
-                        ParsedDetailBookASIN = Mid(ParsedDetailBookASIN, Pos - 9, 10)
+                            ' The ASIN is taken as the ten characters just before "/ref=a" in the
+                            ' link. Pos is zero-based and Mid is one-based, so starting at Pos - 9
+                            ' starts at zero-based Pos - 10. For example, with
+                            ' "/pd/X/ABCDEFGHIJ/ref=a_s", Pos is 16 and Mid(…, 7, 10) gives
+                            ' "ABCDEFGHIJ". If "/ref=a" is absent, Pos is -1, Mid throws, and only
+                            ' this result item is skipped.
+                            Dim Pos As Integer = SearchResultNode.Attributes.Item("href").Value.ToString.IndexOf("/ref=a")
+                            ParsedDetailBookASIN = SearchResultNode.Attributes.Item("href").Value.ToString()
+                            ParsedDetailBookASIN = Mid(ParsedDetailBookASIN, Pos - 9, 10)
 
-                        ' Later steps use this URL: GetPublisherMetadata downloads it to read the
-                        ' publisher.
-                        ParsedDetailURL = "http://www.audible.com/pd?asin=" & ParsedDetailBookASIN
+                            ' Later steps use this URL: GetPublisherMetadata downloads it to read the
+                            ' publisher.
+                            ParsedDetailURL = "http://www.audible.com/pd?asin=" & ParsedDetailBookASIN
 
-                        Dim ImageNodeLargeThumb As HtmlNode
-                        ' Large thumb
-                        ImageNodeLargeThumb = SearchResultNode.SelectSingleNode("img/@src")
+                            Dim ImageNodeLargeThumb As HtmlNode
+                            ' Large thumb
+                            ImageNodeLargeThumb = SearchResultNode.SelectSingleNode("img/@src")
 
-                        If ImageNodeLargeThumb.Attributes.Item("src") IsNot Nothing Then
-                            ' These steps remove the second-to-last dot segment of the image
-                            ' source and keep its extension. The first Mid keeps the text before
-                            ' the last dot, the second keeps the text before the dot before that,
-                            ' and Right puts back the tail from the last dot. For example,
-                            ' "img/abc.small.jpg" becomes "img/abc.small", then "img/abc", then
-                            ' "img/abc.jpg".
-                            ParsedImageURL = Mid(ImageNodeLargeThumb.Attributes.Item("src").Value.ToString(), 1, _
-                                ImageNodeLargeThumb.Attributes.Item("src").Value.ToString().LastIndexOf("."))
-                            ParsedImageURL = Mid(ParsedImageURL, 1, ParsedImageURL.LastIndexOf("."))
+                            If ImageNodeLargeThumb.Attributes.Item("src") IsNot Nothing Then
+                                ' These steps remove the second-to-last dot segment of the image
+                                ' source and keep its extension. The first Mid keeps the text before
+                                ' the last dot, the second keeps the text before the dot before that,
+                                ' and Right puts back the tail from the last dot. For example,
+                                ' "img/abc.small.jpg" becomes "img/abc.small", then "img/abc", then
+                                ' "img/abc.jpg".
+                                ParsedImageURL = Mid(ImageNodeLargeThumb.Attributes.Item("src").Value.ToString(), 1, _
+                                    ImageNodeLargeThumb.Attributes.Item("src").Value.ToString().LastIndexOf("."))
+                                ParsedImageURL = Mid(ParsedImageURL, 1, ParsedImageURL.LastIndexOf("."))
 
-                            ParsedImageURL = ParsedImageURL & Microsoft.VisualBasic.Right(ImageNodeLargeThumb.Attributes.Item("src").Value.ToString(), _
-                                ImageNodeLargeThumb.Attributes.Item("src").Value.ToString().Length - ImageNodeLargeThumb.Attributes.Item("src").Value.ToString().LastIndexOf("."))
+                                ParsedImageURL = ParsedImageURL & Microsoft.VisualBasic.Right(ImageNodeLargeThumb.Attributes.Item("src").Value.ToString(), _
+                                    ImageNodeLargeThumb.Attributes.Item("src").Value.ToString().Length - ImageNodeLargeThumb.Attributes.Item("src").Value.ToString().LastIndexOf("."))
 
-                            ParsedRecord = True
+                                ParsedRecord = True
 
 
-                            ' Add to the list of URLs to pass on
-                            If ParsedRecord = True And _
-                                    Not _UniqueIDs.Contains(ParsedDetailBookASIN) Then
+                                ' Add to the list of URLs to pass on
+                                If ParsedRecord = True And _
+                                        Not _UniqueIDs.Contains(ParsedDetailBookASIN) Then
 
-                                ' The ASIN is recorded before the record is built, so a later
-                                ' result item with the same ASIN fails the Contains test above.
-                                _UniqueIDs.Add(ParsedDetailBookASIN)
+                                    ' The ASIN is recorded before the record is built, so a later
+                                    ' result item with the same ASIN fails the Contains test above.
+                                    _UniqueIDs.Add(ParsedDetailBookASIN)
 
-                                ' create a new record in the metadata collection
-                                CurrentMetadataRecord = New Specialized.NameValueCollection
-                                CurrentMetadataRecord.Set("Provider", "Audible")
-                                CurrentMetadataRecord.Set("Audible ASIN", ParsedDetailBookASIN)
-                                CurrentMetadataRecord.Set("Audiobook URL", ParsedDetailURL)
-                                CurrentMetadataRecord.Set("Image URL", ParsedImageURL)
-                                Me._MetadataRecords.Add(CurrentMetadataRecord)
-                                ' The image key numbers run 1, 2, 3 in the order records are
-                                ' added, not in the order of all result items.
-                                Me._ImageURLs.Add("Audible " & DesiredCounter.ToString, ParsedImageURL)
-                                ParseAudibleImageASIN = True
-                                DesiredCounter = DesiredCounter + 1
+                                    ' create a new record in the metadata collection
+                                    CurrentMetadataRecord = New Specialized.NameValueCollection
+                                    CurrentMetadataRecord.Set("Provider", "Audible")
+                                    CurrentMetadataRecord.Set("Audible ASIN", ParsedDetailBookASIN)
+                                    CurrentMetadataRecord.Set("Audiobook URL", ParsedDetailURL)
+                                    CurrentMetadataRecord.Set("Image URL", ParsedImageURL)
+                                    Me._MetadataRecords.Add(CurrentMetadataRecord)
+                                    ' The image key numbers run 1, 2, 3 in the order records are
+                                    ' added, not in the order of all result items.
+                                    Me._ImageURLs.Add("Audible " & DesiredCounter.ToString, ParsedImageURL)
+                                    ParseAudibleImageASIN = True
+                                    DesiredCounter = DesiredCounter + 1
+
+                                End If
 
                             End If
-
                         End If
                     End If
-                End If
                 Catch Ex As Exception
 
                 End Try

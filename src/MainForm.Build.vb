@@ -38,279 +38,279 @@ Partial Public Class MainForm
         AutoBuildInProcess = True
         SaveInProcess = True
         Try
-        Dim MyBuildTotalTime As System.TimeSpan
-        Dim MyBuildTotalTimeText As String _
-            , CookedName As String
+            Dim MyBuildTotalTime As System.TimeSpan
+            Dim MyBuildTotalTimeText As String _
+                , CookedName As String
 
-        Dim MyBuildStartTime _
-            , MyBuildEndTime As System.DateTime
+            Dim MyBuildStartTime _
+                , MyBuildEndTime As System.DateTime
 
-        Dim SaveFileDialogResult As System.Windows.Forms.DialogResult _
-            , RetVal As String _
-            , MyFileInfo As String
+            Dim SaveFileDialogResult As System.Windows.Forms.DialogResult _
+                , RetVal As String _
+                , MyFileInfo As String
 
-        Dim MySavedColor As System.Drawing.Color _
-            , MyBadSavedColor As System.Drawing.Color
+            Dim MySavedColor As System.Drawing.Color _
+                , MyBadSavedColor As System.Drawing.Color
 
-        Dim HasQuickTimeTracks As Boolean _
-            , HasChapterTracks As Boolean _
-            , MyResult As Boolean _
-            , HasDestinationFile As Boolean
+            Dim HasQuickTimeTracks As Boolean _
+                , HasChapterTracks As Boolean _
+                , MyResult As Boolean _
+                , HasDestinationFile As Boolean
 
-        Dim MyMsg As String _
-            , MyInputFile As Object
+            Dim MyMsg As String _
+                , MyInputFile As Object
 
-        RetVal = ""
+            RetVal = ""
 
-        ' UTC is used for both ends of the timing so the build duration is unaffected by local
-        ' clock changes during a long build.
-        MyBuildStartTime = System.DateTime.UtcNow
+            ' UTC is used for both ends of the timing so the build duration is unaffected by local
+            ' clock changes during a long build.
+            MyBuildStartTime = System.DateTime.UtcNow
 
-        'make sure there is something in the Chapter Definition Grid View
-        AddStartChapter()
+            'make sure there is something in the Chapter Definition Grid View
+            AddStartChapter()
 
-        'make sure there is something in the File Sequence Listing
-        If InputFilesGridView.RowCount > 0 Then
-            ' Validation comes before the save dialog, so a user with a bad chapter list is never
-            ' asked for an output name.
-            If Not ChapterGridErrorTextExists() Then
-                'it seems that everything is in order
-                'raise the Save File dialog
-                'setup the SaveFileDialog
-                If My.Settings.TrackLastUsedOutputDirectory Then
-                    SaveFileDialog1.InitialDirectory = My.Settings.LastUsedOutputDirectory
-                Else
-                    SaveFileDialog1.InitialDirectory = My.Settings.InitialOutputDirectory
-                End If
-                SaveFileDialog1.Filter = "mpeg4 files (*.m4a, *.m4b)|*.m4a;*.m4b|All files (*.*)|*.*"
-                SaveFileDialog1.FilterIndex = 1
-                SaveFileDialog1.RestoreDirectory = True
-                SaveFileDialog1.DefaultExt = "m4b"
-                CookedName = CleanFilename(NameTextBox.Text)
-                ' An empty cleaned name, for example a title made only of characters CleanFilename
-                ' removes, falls back to the fixed default name.
-                If Not (CookedName = "") Then
-                    SaveFileDialog1.FileName = CookedName & ".m4b"
-                Else
-                    SaveFileDialog1.FileName = "MyAudioBook.m4b"
-                End If
-                'Let's select our mp4 output file
-                SaveFileDialog1.Title = "Choose Output File And Location"
-
-                'show the dialog
-                SaveFileDialogResult = SaveFileDialog1.ShowDialog(Me)
-                If SaveFileDialogResult = System.Windows.Forms.DialogResult.OK Then
-                    'use wait cursor
-                    Me.Cursor = Cursors.WaitCursor
-
-                    'lock the interface from user interaction
-                    'to prevent any funny business while saving
-                    LockInterface()
-
-                    MyOutputFileName = SaveFileDialog1.FileName
-
-                    'Save the directory to the settings if so desired
-                    My.Settings.LastUsedOutputDirectory = My.Computer.FileSystem.GetParentPath(SaveFileDialog1.FileName)
-
-                    RetVal = BuildTextTrackFromChapGrid()
-
-                    AxQTControl1.URL = ""
-
-                    ' Clearing the URL and starting an empty movie leaves the control without the
-                    ' previous movie before the output file is written.
-                    AxQTControl1.CreateNewMovie(True)
-
-                    HasQuickTimeTracks = False
-                    ' An existing output file that is also listed as an input sets
-                    ' HasQuickTimeTracks, which clears the second control now and makes
-                    ' BuildQuickTimeBook run once the main build has finished.
-                    HasDestinationFile = System.IO.File.Exists(MyOutputFileName)
-
-                    If HasDestinationFile Then
-                        For Each MyInputFile In InputFilesGridView.Rows
-                            ' Plain string equality: the output path matches only when it is
-                            ' written exactly as in the input grid.
-                            If MyOutputFileName = MyInputFile.Cells(IFDGVFileNameIndex).Value Then
-                                HasQuickTimeTracks = True
-                            End If
-                        Next
-                        If HasQuickTimeTracks Then
-                            AxQTControl2.URL = ""
-                            AxQTControl2.CreateNewMovie(True)
-                        End If
+            'make sure there is something in the File Sequence Listing
+            If InputFilesGridView.RowCount > 0 Then
+                ' Validation comes before the save dialog, so a user with a bad chapter list is never
+                ' asked for an output name.
+                If Not ChapterGridErrorTextExists() Then
+                    'it seems that everything is in order
+                    'raise the Save File dialog
+                    'setup the SaveFileDialog
+                    If My.Settings.TrackLastUsedOutputDirectory Then
+                        SaveFileDialog1.InitialDirectory = My.Settings.LastUsedOutputDirectory
+                    Else
+                        SaveFileDialog1.InitialDirectory = My.Settings.InitialOutputDirectory
                     End If
+                    SaveFileDialog1.Filter = "mpeg4 files (*.m4a, *.m4b)|*.m4a;*.m4b|All files (*.*)|*.*"
+                    SaveFileDialog1.FilterIndex = 1
+                    SaveFileDialog1.RestoreDirectory = True
+                    SaveFileDialog1.DefaultExt = "m4b"
+                    CookedName = CleanFilename(NameTextBox.Text)
+                    ' An empty cleaned name, for example a title made only of characters CleanFilename
+                    ' removes, falls back to the fixed default name.
+                    If Not (CookedName = "") Then
+                        SaveFileDialog1.FileName = CookedName & ".m4b"
+                    Else
+                        SaveFileDialog1.FileName = "MyAudioBook.m4b"
+                    End If
+                    'Let's select our mp4 output file
+                    SaveFileDialog1.Title = "Choose Output File And Location"
 
-                    ' The output is checked for a lock before anything is written, so a file held
-                    ' open elsewhere stops the build before the merge starts.
-                    If Not FileIsLocked(MyOutputFileName) Then
-                        'write out mp4 audio file
-                        MergeMP4Audio()
-                        If Not MergeCompleted Then
-                            Exit Sub
-                        End If
+                    'show the dialog
+                    SaveFileDialogResult = SaveFileDialog1.ShowDialog(Me)
+                    If SaveFileDialogResult = System.Windows.Forms.DialogResult.OK Then
+                        'use wait cursor
+                        Me.Cursor = Cursors.WaitCursor
 
-                        HasChapterTracks = False
+                        'lock the interface from user interaction
+                        'to prevent any funny business while saving
+                        LockInterface()
 
-                        'add a chapter track and artwork tracks
-                        'write chapter track
-                        'write chapter artwork
-                        If HasChapterTracks Then
-                            WriteMP4ChapterTrack()
-                            If CheckForChapterImages() Then
-                                WriteMP4ChapterImageTrack()
-                            End If
-                            WriteMP4Metadata()
-                            MyResult = UpdateTrackBitRate()
-                        Else
-                            'add chapters to MP4 in background
-                            'add artwork to MP4 in background
-                            'add metadata to MP4 in background
-                            WriteMP4ChapterTrackBackground()
-                            ' The chapter picture track is added only when CheckForChapterImages
-                            ' reports pictures, so books without artwork get no empty picture
-                            ' track.
-                            If CheckForChapterImages() Then
-                                WriteMP4ChapterImageTrackBackground()
-                            End If
-                            WriteMP4MetadataAndBitRateBackground()
+                        MyOutputFileName = SaveFileDialog1.FileName
 
-                        End If
+                        'Save the directory to the settings if so desired
+                        My.Settings.LastUsedOutputDirectory = My.Computer.FileSystem.GetParentPath(SaveFileDialog1.FileName)
 
-                        'make MP4 optimized in background
-                        OptimizeMP4InThread()
+                        RetVal = BuildTextTrackFromChapGrid()
 
-                        RetVal = ""
-                        'log the file info for the output file
-                        MyFileInfo = GetDetailedFileInfo(MyOutputFileName, True, True) & vbNewLine
-                        SaveTextToFile(MyFileInfo, MyTempDir & "CandV.log", True, RetVal)
-                        'get the time required to build the audiobook
-                        MyBuildEndTime = System.DateTime.UtcNow
-                        MyBuildTotalTime = MyBuildEndTime - MyBuildStartTime
-                        'write to log file
-                        MyBuildTotalTimeText = "Status:  Build Completed In " & Format(MyBuildTotalTime.Hours, "00") & ":" & Format(MyBuildTotalTime.Minutes, "00") & ":" & Format(MyBuildTotalTime.Seconds, "00")
-                        StatusBarLabel.Text = MyBuildTotalTimeText
-                        ' DoEvents lets the status bar repaint before the log write and sound
-                        ' play, because this handler runs on the UI thread.
-                        System.Windows.Forms.Application.DoEvents()
-                        SaveTextToFile(StatusBarLabel.Text, MyTempDir & "CandV.log", True, RetVal)
-                        My.Computer.Audio.Play(My.Resources.notify, AudioPlayMode.Background)
-                        If iTunesFound Then
-                            'add to iTunes
-                            If My.Settings.AddToiTunes = "True" Then
-                                'yes all the time
-                                StatusBarLabel.Text = "Status:  Adding Audiobook to iTunes"
-                                System.Windows.Forms.Application.DoEvents()
-                                Dim NewiTEncoder As New iTEncoder
-                                If NewiTEncoder.AddFileToiTunes(MyOutputFileName, Me) Then
-                                    StatusBarLabel.Text = "Status:  Audiobook added to iTunes"
-                                    System.Windows.Forms.Application.DoEvents()
-                                    ' The short pause on success and the longer one on failure
-                                    ' keep each message on screen long enough to read before the
-                                    ' status changes again.
-                                    Delay(0.5)
-                                Else
-                                    StatusBarLabel.Text = "Status:  Unable to add Audiobook to iTunes"
-                                    System.Windows.Forms.Application.DoEvents()
-                                    Delay(2)
+                        AxQTControl1.URL = ""
+
+                        ' Clearing the URL and starting an empty movie leaves the control without the
+                        ' previous movie before the output file is written.
+                        AxQTControl1.CreateNewMovie(True)
+
+                        HasQuickTimeTracks = False
+                        ' An existing output file that is also listed as an input sets
+                        ' HasQuickTimeTracks, which clears the second control now and makes
+                        ' BuildQuickTimeBook run once the main build has finished.
+                        HasDestinationFile = System.IO.File.Exists(MyOutputFileName)
+
+                        If HasDestinationFile Then
+                            For Each MyInputFile In InputFilesGridView.Rows
+                                ' Plain string equality: the output path matches only when it is
+                                ' written exactly as in the input grid.
+                                If MyOutputFileName = MyInputFile.Cells(IFDGVFileNameIndex).Value Then
+                                    HasQuickTimeTracks = True
                                 End If
-                            ElseIf My.Settings.AddToiTunes = "Ask" Then
-                                'only ask if we really want to
-                                MyMsg = "Do you want to add the" & vbNewLine
-                                MyMsg &= "completed audiobook to" & vbNewLine
-                                MyMsg &= "the iTunes Library?"
+                            Next
+                            If HasQuickTimeTracks Then
+                                AxQTControl2.URL = ""
+                                AxQTControl2.CreateNewMovie(True)
+                            End If
+                        End If
 
-                                ' The save dialog's result variable is reused here to hold the
-                                ' Yes/No answer.
-                                SaveFileDialogResult = MessageBoxEx.MyMsgBoxYN(MyMsg, MsgBoxStyle.Question, "Add to iTunes?")
+                        ' The output is checked for a lock before anything is written, so a file held
+                        ' open elsewhere stops the build before the merge starts.
+                        If Not FileIsLocked(MyOutputFileName) Then
+                            'write out mp4 audio file
+                            MergeMP4Audio()
+                            If Not MergeCompleted Then
+                                Exit Sub
+                            End If
 
-                                If SaveFileDialogResult = System.Windows.Forms.DialogResult.Yes Then
+                            HasChapterTracks = False
+
+                            'add a chapter track and artwork tracks
+                            'write chapter track
+                            'write chapter artwork
+                            If HasChapterTracks Then
+                                WriteMP4ChapterTrack()
+                                If CheckForChapterImages() Then
+                                    WriteMP4ChapterImageTrack()
+                                End If
+                                WriteMP4Metadata()
+                                MyResult = UpdateTrackBitRate()
+                            Else
+                                'add chapters to MP4 in background
+                                'add artwork to MP4 in background
+                                'add metadata to MP4 in background
+                                WriteMP4ChapterTrackBackground()
+                                ' The chapter picture track is added only when CheckForChapterImages
+                                ' reports pictures, so books without artwork get no empty picture
+                                ' track.
+                                If CheckForChapterImages() Then
+                                    WriteMP4ChapterImageTrackBackground()
+                                End If
+                                WriteMP4MetadataAndBitRateBackground()
+
+                            End If
+
+                            'make MP4 optimized in background
+                            OptimizeMP4InThread()
+
+                            RetVal = ""
+                            'log the file info for the output file
+                            MyFileInfo = GetDetailedFileInfo(MyOutputFileName, True, True) & vbNewLine
+                            SaveTextToFile(MyFileInfo, MyTempDir & "CandV.log", True, RetVal)
+                            'get the time required to build the audiobook
+                            MyBuildEndTime = System.DateTime.UtcNow
+                            MyBuildTotalTime = MyBuildEndTime - MyBuildStartTime
+                            'write to log file
+                            MyBuildTotalTimeText = "Status:  Build Completed In " & Format(MyBuildTotalTime.Hours, "00") & ":" & Format(MyBuildTotalTime.Minutes, "00") & ":" & Format(MyBuildTotalTime.Seconds, "00")
+                            StatusBarLabel.Text = MyBuildTotalTimeText
+                            ' DoEvents lets the status bar repaint before the log write and sound
+                            ' play, because this handler runs on the UI thread.
+                            System.Windows.Forms.Application.DoEvents()
+                            SaveTextToFile(StatusBarLabel.Text, MyTempDir & "CandV.log", True, RetVal)
+                            My.Computer.Audio.Play(My.Resources.notify, AudioPlayMode.Background)
+                            If iTunesFound Then
+                                'add to iTunes
+                                If My.Settings.AddToiTunes = "True" Then
+                                    'yes all the time
+                                    StatusBarLabel.Text = "Status:  Adding Audiobook to iTunes"
+                                    System.Windows.Forms.Application.DoEvents()
                                     Dim NewiTEncoder As New iTEncoder
                                     If NewiTEncoder.AddFileToiTunes(MyOutputFileName, Me) Then
                                         StatusBarLabel.Text = "Status:  Audiobook added to iTunes"
                                         System.Windows.Forms.Application.DoEvents()
+                                        ' The short pause on success and the longer one on failure
+                                        ' keep each message on screen long enough to read before the
+                                        ' status changes again.
                                         Delay(0.5)
                                     Else
                                         StatusBarLabel.Text = "Status:  Unable to add Audiobook to iTunes"
                                         System.Windows.Forms.Application.DoEvents()
                                         Delay(2)
                                     End If
+                                ElseIf My.Settings.AddToiTunes = "Ask" Then
+                                    'only ask if we really want to
+                                    MyMsg = "Do you want to add the" & vbNewLine
+                                    MyMsg &= "completed audiobook to" & vbNewLine
+                                    MyMsg &= "the iTunes Library?"
+
+                                    ' The save dialog's result variable is reused here to hold the
+                                    ' Yes/No answer.
+                                    SaveFileDialogResult = MessageBoxEx.MyMsgBoxYN(MyMsg, MsgBoxStyle.Question, "Add to iTunes?")
+
+                                    If SaveFileDialogResult = System.Windows.Forms.DialogResult.Yes Then
+                                        Dim NewiTEncoder As New iTEncoder
+                                        If NewiTEncoder.AddFileToiTunes(MyOutputFileName, Me) Then
+                                            StatusBarLabel.Text = "Status:  Audiobook added to iTunes"
+                                            System.Windows.Forms.Application.DoEvents()
+                                            Delay(0.5)
+                                        Else
+                                            StatusBarLabel.Text = "Status:  Unable to add Audiobook to iTunes"
+                                            System.Windows.Forms.Application.DoEvents()
+                                            Delay(2)
+                                        End If
+                                    End If
                                 End If
                             End If
+
+                            'build is complete
+                            'let the user know that we completed the save operation
+                            StatusBarLabel.Text = MyBuildTotalTimeText
+                            System.Windows.Forms.Application.DoEvents()
+
+                        Else
+                            'show that the build failed
+                            StatusBarLabel.Text = "Status:  Build Failed"
+                            System.Windows.Forms.Application.DoEvents()
+
+                            MyMsg = ""
+                            MyMsg = "Unable to overwrite the existing output file." & vbNewLine
+                            MyMsg &= "Another applcation may be using the file or" & vbNewLine
+                            MyMsg &= "you do not have sufficient priviledges." & vbNewLine
+                            MyMsg &= "Free up the file, specify a new output filename" & vbNewLine
+                            MyMsg &= "or delete the file manually before trying again."
+
+                            MessageBoxEx.MyMsgBox(MyMsg, MsgBoxStyle.Exclamation, "Save Audiobook Error")
+
                         End If
+                        ' The interface is unlocked on both the success and the locked-file paths, and
+                        ' the 2-second delay keeps the final status visible before it returns to
+                        ' "Ready".
+                        UnlockInterface()
+                        Delay(2)
+                        StatusBarLabel.Text = "Ready"
 
-                        'build is complete
-                        'let the user know that we completed the save operation
-                        StatusBarLabel.Text = MyBuildTotalTimeText
+                        If HasQuickTimeTracks Then
+                            ' BuildQuickTimeBook runs after the interface is unlocked and after the
+                            ' normal build, only for the case where the output overwrote one of its
+                            ' inputs.
+                            BuildQuickTimeBook()
+                        End If
                         System.Windows.Forms.Application.DoEvents()
-
-                    Else
-                        'show that the build failed
-                        StatusBarLabel.Text = "Status:  Build Failed"
-                        System.Windows.Forms.Application.DoEvents()
-
-                        MyMsg = ""
-                        MyMsg = "Unable to overwrite the existing output file." & vbNewLine
-                        MyMsg &= "Another applcation may be using the file or" & vbNewLine
-                        MyMsg &= "you do not have sufficient priviledges." & vbNewLine
-                        MyMsg &= "Free up the file, specify a new output filename" & vbNewLine
-                        MyMsg &= "or delete the file manually before trying again."
-
-                        MessageBoxEx.MyMsgBox(MyMsg, MsgBoxStyle.Exclamation, "Save Audiobook Error")
-
+                        'set cursor back to normal
+                        Me.Cursor = Cursors.Default
                     End If
-                    ' The interface is unlocked on both the success and the locked-file paths, and
-                    ' the 2-second delay keeps the final status visible before it returns to
-                    ' "Ready".
-                    UnlockInterface()
+                Else
+                    'the user has stuff needing correction in the Chapter Definition List
+                    'select that tab
+                    TabControlEX1.SelectTab(ChapterTab) 'Show the ChapterDef tab
+                    'move the cursor to the first thing that needs fixin
+                    GotoFirstChapterGridError()
+
+                    'something is wrong in the chapter page of the gui
+                    My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
+                    ' The status text is shown in red for 2 seconds, then the original color and
+                    ' "Ready" come back; the same pattern is used for the empty-file-list case below.
+                    MySavedColor = StatusBarLabel.ForeColor
+                    MyBadSavedColor = Color.Red
+                    StatusBarLabel.ForeColor = MyBadSavedColor
+                    StatusBarLabel.Text = "Error: Chapter definitions failed validation.  Please correct any errors."
                     Delay(2)
+                    StatusBarLabel.ForeColor = MySavedColor
                     StatusBarLabel.Text = "Ready"
-
-                    If HasQuickTimeTracks Then
-                        ' BuildQuickTimeBook runs after the interface is unlocked and after the
-                        ' normal build, only for the case where the output overwrote one of its
-                        ' inputs.
-                        BuildQuickTimeBook()
-                    End If
                     System.Windows.Forms.Application.DoEvents()
-                    'set cursor back to normal
-                    Me.Cursor = Cursors.Default
                 End If
             Else
-                'the user has stuff needing correction in the Chapter Definition List
-                'select that tab
-                TabControlEX1.SelectTab(ChapterTab) 'Show the ChapterDef tab
-                'move the cursor to the first thing that needs fixin
-                GotoFirstChapterGridError()
-
-                'something is wrong in the chapter page of the gui
+                'there are no input files listed as yet
+                'let the user know
                 My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
-                ' The status text is shown in red for 2 seconds, then the original color and
-                ' "Ready" come back; the same pattern is used for the empty-file-list case below.
                 MySavedColor = StatusBarLabel.ForeColor
                 MyBadSavedColor = Color.Red
                 StatusBarLabel.ForeColor = MyBadSavedColor
-                StatusBarLabel.Text = "Error: Chapter definitions failed validation.  Please correct any errors."
+                StatusBarLabel.Text = "Error: no audio files have been specified."
                 Delay(2)
                 StatusBarLabel.ForeColor = MySavedColor
                 StatusBarLabel.Text = "Ready"
+                ' Focus moves to the Add button because adding files is the only way out of this
+                ' error.
+                AddButton.Select()
                 System.Windows.Forms.Application.DoEvents()
             End If
-        Else
-            'there are no input files listed as yet
-            'let the user know
-            My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
-            MySavedColor = StatusBarLabel.ForeColor
-            MyBadSavedColor = Color.Red
-            StatusBarLabel.ForeColor = MyBadSavedColor
-            StatusBarLabel.Text = "Error: no audio files have been specified."
-            Delay(2)
-            StatusBarLabel.ForeColor = MySavedColor
-            StatusBarLabel.Text = "Ready"
-            ' Focus moves to the Add button because adding files is the only way out of this
-            ' error.
-            AddButton.Select()
-            System.Windows.Forms.Application.DoEvents()
-        End If
         Finally
             If Me.Cursor Is Cursors.WaitCursor Then
                 UnlockInterface()

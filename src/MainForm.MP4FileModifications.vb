@@ -67,76 +67,76 @@ Partial Public Class MainForm
                 ' result stays False.
                 If iRet <> 0 Then
                     Try
-                    ' Index 0 with type soun picks the first audio track. Its id is both the
-                    ' reference for the new track and the source of the duration and timescale.
-                    iCurAudioTrackId = libmp4v2.MP4FindTrackId(iRet, 0, "soun", 0)
-                    If iCurAudioTrackId = 0 Then
-                        OutputLines &= "URL Failure: Could not find audio track in file """ & MyOutputFileName & """" & vbCrLf
-                    Else
-                        iDuration = libmp4v2.MP4GetTrackDuration(iRet, iCurAudioTrackId)
-                        iTimeScale = libmp4v2.MP4GetTrackTimeScale(iRet, iCurAudioTrackId)
-                        ' iMaxDuration is the timescale for every chapter time below: either the
-                        ' audio track's own timescale or 1000 units per second.
-                        If My.MySettings.Default.UseAudioTimescaleForChapters Then
-                            iMaxDuration = iTimeScale
+                        ' Index 0 with type soun picks the first audio track. Its id is both the
+                        ' reference for the new track and the source of the duration and timescale.
+                        iCurAudioTrackId = libmp4v2.MP4FindTrackId(iRet, 0, "soun", 0)
+                        If iCurAudioTrackId = 0 Then
+                            OutputLines &= "URL Failure: Could not find audio track in file """ & MyOutputFileName & """" & vbCrLf
                         Else
-                            iMaxDuration = 1000
-                        End If
-                        iURLTrackId = libmp4v2.MP4AddURLTrack(iRet,
-                                                              iCurAudioTrackId,
-                                                              iMaxDuration,
-                                                              CUShort(My.MySettings.Default.ChapterDisplaySize),
-                                                              CUShort(My.MySettings.Default.ChapterDisplaySize))
-                        ' Converts the audio length into that timescale. For example, 2,646,000
-                        ' units at 44100 is 60 seconds, which becomes 60,000 at a timescale of
-                        ' 1000.
-                        iMaxSample = libmp4v2.MP4ConvertTime(iDuration, iTimeScale, iMaxDuration)
-                        ' Each property is addressed by its atom path inside the new track. The
-                        ' returned flag is overwritten by the next call and not examined, so a
-                        ' property that fails to set does not stop the write.
-                        lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("tkhd.flags"), 1)
-                        lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("tkhd.layer"), 65535)
-                        lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("mdia.minf.stbl.stsd.tx3g.horizontalJustification"), 1)
-                        lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("mdia.minf.stbl.stsd.tx3g.verticalJustification"), -1)
-
-                        ' Each row's entry lasts until the next row's start, so rows are expected
-                        ' in ascending start-time order. Both timecodes are converted with the
-                        ' same iMaxDuration scale, so their difference is already in track units.
-                        For i = 0 To ChaptersGridView.RowCount - 1
-                            If i < ChaptersGridView.RowCount - 1 Then
-                                ' End time for the chapter is calculated based on the time of the next chapter
-                                iStartIME = GetLengthFromTimeCode(ChaptersGridView.Rows(i).Cells(CDGVStartTimeIndex).Value, iMaxDuration)
-                                iEndTime = GetLengthFromTimeCode(ChaptersGridView.Rows(i + 1).Cells(CDGVStartTimeIndex).Value, iMaxDuration)
-                                iCurDuration = iEndTime - iStartIME
+                            iDuration = libmp4v2.MP4GetTrackDuration(iRet, iCurAudioTrackId)
+                            iTimeScale = libmp4v2.MP4GetTrackTimeScale(iRet, iCurAudioTrackId)
+                            ' iMaxDuration is the timescale for every chapter time below: either the
+                            ' audio track's own timescale or 1000 units per second.
+                            If My.MySettings.Default.UseAudioTimescaleForChapters Then
+                                iMaxDuration = iTimeScale
                             Else
-                                ' Only for the last record, will the end time be calculated relative to the total playing time of the audiobook
-                                iStartIME = GetLengthFromTimeCode(ChaptersGridView.Rows(i).Cells(CDGVStartTimeIndex).Value, iMaxDuration)
-                                ' The last entry runs to the end of the audio: with iMaxSample
-                                ' 60,000 and a start of 45,000, it lasts 15,000 units.
-                                iCurDuration = Convert.ToUInt64(iMaxSample - iStartIME)
+                                iMaxDuration = 1000
                             End If
-                            sChapterText = CStr(ChaptersGridView.Rows(i).Cells(CDGVChapterNameIndex).Value)
-                            sStartTimecode = CStr(ChaptersGridView.Rows(i).Cells(CDGVStartTimeIndex).Value)
-                            sChapterText = "Bratano Software" & CStr(i + 1)
-                            sChapterURL = "http://www.lodensoftware.com"
-                            ' Only a duration is passed for each entry, so entries are appended in
-                            ' grid order and that order must match playing order.
-                            libmp4v2.MP4AddURL(iRet,
-                                               iURLTrackId,
-                                               iCurDuration,
-                                               sChapterText,
-                                               sChapterURL)
-                            ' The logged name is the text passed to MP4AddURL, shown with the
-                            ' grid's start timecode and the computed duration.
-                            OutputLines &= "URL Success: Name = " & sChapterText & ", Time = " & sStartTimecode & ", Duration = " &
-                                            iCurDuration & vbCrLf
-                        Next
-                        WriteMP4URLTrack = True
-                    End If
+                            iURLTrackId = libmp4v2.MP4AddURLTrack(iRet,
+                                                                  iCurAudioTrackId,
+                                                                  iMaxDuration,
+                                                                  CUShort(My.MySettings.Default.ChapterDisplaySize),
+                                                                  CUShort(My.MySettings.Default.ChapterDisplaySize))
+                            ' Converts the audio length into that timescale. For example, 2,646,000
+                            ' units at 44100 is 60 seconds, which becomes 60,000 at a timescale of
+                            ' 1000.
+                            iMaxSample = libmp4v2.MP4ConvertTime(iDuration, iTimeScale, iMaxDuration)
+                            ' Each property is addressed by its atom path inside the new track. The
+                            ' returned flag is overwritten by the next call and not examined, so a
+                            ' property that fails to set does not stop the write.
+                            lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("tkhd.flags"), 1)
+                            lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("tkhd.layer"), 65535)
+                            lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("mdia.minf.stbl.stsd.tx3g.horizontalJustification"), 1)
+                            lPropValue = libmp4v2.MP4SetTrackIntegerProperty(iRet, iURLTrackId, StrToUTF8ByteArray("mdia.minf.stbl.stsd.tx3g.verticalJustification"), -1)
+
+                            ' Each row's entry lasts until the next row's start, so rows are expected
+                            ' in ascending start-time order. Both timecodes are converted with the
+                            ' same iMaxDuration scale, so their difference is already in track units.
+                            For i = 0 To ChaptersGridView.RowCount - 1
+                                If i < ChaptersGridView.RowCount - 1 Then
+                                    ' End time for the chapter is calculated based on the time of the next chapter
+                                    iStartIME = GetLengthFromTimeCode(ChaptersGridView.Rows(i).Cells(CDGVStartTimeIndex).Value, iMaxDuration)
+                                    iEndTime = GetLengthFromTimeCode(ChaptersGridView.Rows(i + 1).Cells(CDGVStartTimeIndex).Value, iMaxDuration)
+                                    iCurDuration = iEndTime - iStartIME
+                                Else
+                                    ' Only for the last record, will the end time be calculated relative to the total playing time of the audiobook
+                                    iStartIME = GetLengthFromTimeCode(ChaptersGridView.Rows(i).Cells(CDGVStartTimeIndex).Value, iMaxDuration)
+                                    ' The last entry runs to the end of the audio: with iMaxSample
+                                    ' 60,000 and a start of 45,000, it lasts 15,000 units.
+                                    iCurDuration = Convert.ToUInt64(iMaxSample - iStartIME)
+                                End If
+                                sChapterText = CStr(ChaptersGridView.Rows(i).Cells(CDGVChapterNameIndex).Value)
+                                sStartTimecode = CStr(ChaptersGridView.Rows(i).Cells(CDGVStartTimeIndex).Value)
+                                sChapterText = "Bratano Software" & CStr(i + 1)
+                                sChapterURL = "http://www.lodensoftware.com"
+                                ' Only a duration is passed for each entry, so entries are appended in
+                                ' grid order and that order must match playing order.
+                                libmp4v2.MP4AddURL(iRet,
+                                                   iURLTrackId,
+                                                   iCurDuration,
+                                                   sChapterText,
+                                                   sChapterURL)
+                                ' The logged name is the text passed to MP4AddURL, shown with the
+                                ' grid's start timecode and the computed duration.
+                                OutputLines &= "URL Success: Name = " & sChapterText & ", Time = " & sStartTimecode & ", Duration = " &
+                                                iCurDuration & vbCrLf
+                            Next
+                            WriteMP4URLTrack = True
+                        End If
                     Finally
-                    ' The handle is closed whenever the open succeeded, whether or not an audio
-                    ' track was found.
-                    libmp4v2.MP4Close(iRet)
+                        ' The handle is closed whenever the open succeeded, whether or not an audio
+                        ' track was found.
+                        libmp4v2.MP4Close(iRet)
                     End Try
                 End If
 

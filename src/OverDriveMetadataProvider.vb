@@ -218,83 +218,83 @@ Public Class OverDriveMetadataProvider
                 ' 10 gives Mid start 15, which is 0-based index 14. From there 36 characters are
                 ' taken and uppercased.
                 Try
-                aNodeCollection = searchNode.Item(i).SelectNodes(".//a[@href]")
+                    aNodeCollection = searchNode.Item(i).SelectNodes(".//a[@href]")
 
-                'Get OverDriveID from detail url
-                OverDriveIDFromDetailURL = Mid(aNodeCollection.Item(0).Attributes("href").Value.ToString(), (aNodeCollection.Item(0).Attributes("href").Value.ToString().IndexOf("/ti/") + 5), 36).ToUpper
+                    'Get OverDriveID from detail url
+                    OverDriveIDFromDetailURL = Mid(aNodeCollection.Item(0).Attributes("href").Value.ToString(), (aNodeCollection.Item(0).Attributes("href").Value.ToString().IndexOf("/ti/") + 5), 36).ToUpper
 
-                'Get OverDriveID and image url from cover image tag
-                Dim imgNode As HtmlAgilityPack.HtmlNode = aNodeCollection(0).SelectSingleNode("img/@src")
-                ' A cover image without a src attribute adds nothing for this div.
-                If imgNode.Attributes("src") IsNot Nothing Then
-                    ' IndexOf("{") + 2 starts one character after the brace. If there is no brace,
-                    ' IndexOf returns -1 and Mid starts at 1. This ID is not uppercased, unlike
-                    ' the detail ID.
-                    OverDriveIDFromCoverURL = Mid(imgNode.Attributes("src").Value.ToString(), (imgNode.Attributes("src").Value.ToString().IndexOf("{") + 2), 36)
-                    ImageURL = imgNode.Attributes("src").Value.ToString()
-                    'Replace the thumbnail image type with image type 100
-                    If ImageURL.Contains("ImageType-200") Then
-                        ' Type-200 thumbnails are rewritten to the type-100 jpg image by changing
-                        ' the type, file name and extension.
-                        ImageURL = ImageURL.Replace("ImageType-200", "ImageType-100")
-                        ImageURL = ImageURL.Replace("Img200.", "Img100.")
-                        ImageURL = ImageURL.Replace(".gif", ".jpg")
-                    ElseIf Left(ImageURL, 1) = "/" Then
-                        ' A relative path is made absolute on the search host.
-                        ImageURL = "http://search.overdrive.com" & ImageURL
-                    Else
-                        ' Any other absolute URL is replaced with the catalogue's no-cover image.
-                        ImageURL = "http://search.overdrive.com/Content/Images/noCoverImg.jpg"
-                    End If
-
-                    'Get OverDrive ID from img tag
-                    HaveCoverID = True
-
-                    'Find Format ID
-                    If Not aNodeCollection(1).Attributes("href") Is Nothing Then
-                        ' The second link's href decides the format. Only an explicit
-                        ' FormatType-25 gives "25"; everything else, including no match, gives
-                        ' "425". This means HaveFormatID is True whenever the href exists.
-                        If aNodeCollection(1).Attributes("href").Value.ToString Like "*/FormatType-25/*" Then
-                            FormatID = "25"
-                        ElseIf aNodeCollection(1).Attributes("href").Value.ToString Like "*/FormatType-425/*" Then
-                            FormatID = "425"
+                    'Get OverDriveID and image url from cover image tag
+                    Dim imgNode As HtmlAgilityPack.HtmlNode = aNodeCollection(0).SelectSingleNode("img/@src")
+                    ' A cover image without a src attribute adds nothing for this div.
+                    If imgNode.Attributes("src") IsNot Nothing Then
+                        ' IndexOf("{") + 2 starts one character after the brace. If there is no brace,
+                        ' IndexOf returns -1 and Mid starts at 1. This ID is not uppercased, unlike
+                        ' the detail ID.
+                        OverDriveIDFromCoverURL = Mid(imgNode.Attributes("src").Value.ToString(), (imgNode.Attributes("src").Value.ToString().IndexOf("{") + 2), 36)
+                        ImageURL = imgNode.Attributes("src").Value.ToString()
+                        'Replace the thumbnail image type with image type 100
+                        If ImageURL.Contains("ImageType-200") Then
+                            ' Type-200 thumbnails are rewritten to the type-100 jpg image by changing
+                            ' the type, file name and extension.
+                            ImageURL = ImageURL.Replace("ImageType-200", "ImageType-100")
+                            ImageURL = ImageURL.Replace("Img200.", "Img100.")
+                            ImageURL = ImageURL.Replace(".gif", ".jpg")
+                        ElseIf Left(ImageURL, 1) = "/" Then
+                            ' A relative path is made absolute on the search host.
+                            ImageURL = "http://search.overdrive.com" & ImageURL
                         Else
-                            FormatID = "425"
-                        End If
-                        HaveFormatID = True
-                    End If
-
-                    ' Duplicates are detected by the cover ID. _UniqueIDs is a field and nothing
-                    ' here clears it, so a title seen in an earlier query on the same instance is
-                    ' skipped.
-                    If HaveCoverID And HaveFormatID And Not _UniqueIDs.Contains(OverDriveIDFromCoverURL) Then
-                        _UniqueIDs.Add(OverDriveIDFromCoverURL)
-                        Dim aMetadataRecord As New System.Collections.Specialized.NameValueCollection
-                        aMetadataRecord.Set("Provider", "OverDrive")
-                        ' Both branches store the detail-URL ID: it is used when the IDs differ,
-                        ' and when they match the cover ID equals it. The comparison is
-                        ' case-sensitive.
-                        If Not OverDriveIDFromDetailURL = OverDriveIDFromCoverURL Then
-                            aMetadataRecord.Set("OverDrive ID", OverDriveIDFromDetailURL)
-                        Else
-                            aMetadataRecord.Set("OverDrive ID", OverDriveIDFromCoverURL)
+                            ' Any other absolute URL is replaced with the catalogue's no-cover image.
+                            ImageURL = "http://search.overdrive.com/Content/Images/noCoverImg.jpg"
                         End If
 
-                        aMetadataRecord.Set("Audiobook URL", "")
-                        aMetadataRecord.Set("Image URL", ImageURL)
-                        aMetadataRecord.Set("Format ID", FormatID)
+                        'Get OverDrive ID from img tag
+                        HaveCoverID = True
 
-                        _MetadataRecords.Add(aMetadataRecord)
-                        ' Keys follow j, so they are "OverDrive 1", "OverDrive 2" and so on in
-                        ' listing order. Removals in GetMetadata do not renumber them.
-                        _ImageURLs.Add("OverDrive " & j.ToString, ImageURL)
-                        bolreturn = True
-                        HaveCoverID = False
-                        HaveFormatID = False
-                        j += 1
+                        'Find Format ID
+                        If Not aNodeCollection(1).Attributes("href") Is Nothing Then
+                            ' The second link's href decides the format. Only an explicit
+                            ' FormatType-25 gives "25"; everything else, including no match, gives
+                            ' "425". This means HaveFormatID is True whenever the href exists.
+                            If aNodeCollection(1).Attributes("href").Value.ToString Like "*/FormatType-25/*" Then
+                                FormatID = "25"
+                            ElseIf aNodeCollection(1).Attributes("href").Value.ToString Like "*/FormatType-425/*" Then
+                                FormatID = "425"
+                            Else
+                                FormatID = "425"
+                            End If
+                            HaveFormatID = True
+                        End If
+
+                        ' Duplicates are detected by the cover ID. _UniqueIDs is a field and nothing
+                        ' here clears it, so a title seen in an earlier query on the same instance is
+                        ' skipped.
+                        If HaveCoverID And HaveFormatID And Not _UniqueIDs.Contains(OverDriveIDFromCoverURL) Then
+                            _UniqueIDs.Add(OverDriveIDFromCoverURL)
+                            Dim aMetadataRecord As New System.Collections.Specialized.NameValueCollection
+                            aMetadataRecord.Set("Provider", "OverDrive")
+                            ' Both branches store the detail-URL ID: it is used when the IDs differ,
+                            ' and when they match the cover ID equals it. The comparison is
+                            ' case-sensitive.
+                            If Not OverDriveIDFromDetailURL = OverDriveIDFromCoverURL Then
+                                aMetadataRecord.Set("OverDrive ID", OverDriveIDFromDetailURL)
+                            Else
+                                aMetadataRecord.Set("OverDrive ID", OverDriveIDFromCoverURL)
+                            End If
+
+                            aMetadataRecord.Set("Audiobook URL", "")
+                            aMetadataRecord.Set("Image URL", ImageURL)
+                            aMetadataRecord.Set("Format ID", FormatID)
+
+                            _MetadataRecords.Add(aMetadataRecord)
+                            ' Keys follow j, so they are "OverDrive 1", "OverDrive 2" and so on in
+                            ' listing order. Removals in GetMetadata do not renumber them.
+                            _ImageURLs.Add("OverDrive " & j.ToString, ImageURL)
+                            bolreturn = True
+                            HaveCoverID = False
+                            HaveFormatID = False
+                            j += 1
+                        End If
                     End If
-                End If
                 Catch ex As Exception
                     ' An entry that cannot be read is skipped.
                 End Try

@@ -101,20 +101,20 @@ Public Class SingleInstanceListener
             ' end and ReadLine returns Nothing.
             Me.m_ServerPipe.WaitForConnection()
             Try
-            Using sr As New System.IO.StreamReader(Me.m_ServerPipe)
-                Dim data As New Text.StringBuilder
-                Do
-                    Dim s As String = sr.ReadLine
-                    If s Is Nothing Then Exit Do
-                    ' Lines are joined with no separator, so line breaks inside an argument are
-                    ' lost.
-                    data.Append(s)
-                Loop
+                Using sr As New System.IO.StreamReader(Me.m_ServerPipe)
+                    Dim data As New Text.StringBuilder
+                    Do
+                        Dim s As String = sr.ReadLine
+                        If s Is Nothing Then Exit Do
+                        ' Lines are joined with no separator, so line breaks inside an argument are
+                        ' lost.
+                        data.Append(s)
+                    Loop
 
-                ' Posting through the captured context makes StartUpNextInstance fire there
-                ' instead of on the listener thread.
-                Me.m_sync.Post(AddressOf OnStartUpNextInstanceCallback, GetArgsFromXML(data.ToString))
-            End Using
+                    ' Posting through the captured context makes StartUpNextInstance fire there
+                    ' instead of on the listener thread.
+                    Me.m_sync.Post(AddressOf OnStartUpNextInstanceCallback, GetArgsFromXML(data.ToString))
+                End Using
             Catch ex As Exception
                 ' A message that cannot be read or parsed is dropped, and the server waits for
                 ' the next copy.

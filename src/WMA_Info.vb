@@ -45,51 +45,51 @@ Public Class WMA_Info
         End Try
 
         Try
-        ' read in the first GUID in the file
-        If readGUID(FileGUID) Then
-            If FileGUID <> hdrGUID Then
+            ' read in the first GUID in the file
+            If readGUID(FileGUID) Then
+                If FileGUID <> hdrGUID Then
+                    Return False
+                End If
+            Else
                 Return False
             End If
-        Else
-            Return False
-        End If
-        ' skip over 
-        '    int64 file size
-        '    int32 number of header objects
-        '    byte[2] reserved, must be 0x01 0x02
-        br.ReadInt64()
-        br.ReadInt32()
+            ' skip over 
+            '    int64 file size
+            '    int32 number of header objects
+            '    byte[2] reserved, must be 0x01 0x02
+            br.ReadInt64()
+            br.ReadInt32()
 
-        br.ReadBytes(2)
-        IsWMAFile = False
-        ' Each pass reads one object's 16-byte GUID and 8-byte size, and the loop ends once fewer
-        ' than 16 bytes remain.
-        Do While readGUID(FileGUID)
-            PeekGUID = FileGUID.ToString()
-            ' read in the length of the block
-            pos = br.ReadInt64()
-            ' The stored size includes the GUID and size fields, so anything below 24 cannot be
-            ' valid, and a size larger than the remaining bytes stops the scan instead of seeking
-            ' past the end.
-            If pos < 24 OrElse pos > stream.Length - br.BaseStream.Position Then
-                Exit Do
-            End If
-            If FileGUID = CodecListGUID Then
-                ' Finding the codec list marks the file as WMA even if no audio codec name can be
-                ' read from it.
-                IsWMAFile = True
-                MyCodecName = GetAudioCodecName()
-                Exit Do
-            Else
-                ' skip to the end of the block, allowing for the
-                ' 16-byte GUID and 8-byte length we just read
-                pos = pos - 24
-                ' For example, a block size of 100 moves the stream 76 bytes past the size field,
-                ' to the next object's GUID.
-                br.BaseStream.Position += pos
-            End If
-        Loop
-        Return IsWMAFile
+            br.ReadBytes(2)
+            IsWMAFile = False
+            ' Each pass reads one object's 16-byte GUID and 8-byte size, and the loop ends once fewer
+            ' than 16 bytes remain.
+            Do While readGUID(FileGUID)
+                PeekGUID = FileGUID.ToString()
+                ' read in the length of the block
+                pos = br.ReadInt64()
+                ' The stored size includes the GUID and size fields, so anything below 24 cannot be
+                ' valid, and a size larger than the remaining bytes stops the scan instead of seeking
+                ' past the end.
+                If pos < 24 OrElse pos > stream.Length - br.BaseStream.Position Then
+                    Exit Do
+                End If
+                If FileGUID = CodecListGUID Then
+                    ' Finding the codec list marks the file as WMA even if no audio codec name can be
+                    ' read from it.
+                    IsWMAFile = True
+                    MyCodecName = GetAudioCodecName()
+                    Exit Do
+                Else
+                    ' skip to the end of the block, allowing for the
+                    ' 16-byte GUID and 8-byte length we just read
+                    pos = pos - 24
+                    ' For example, a block size of 100 moves the stream 76 bytes past the size field,
+                    ' to the next object's GUID.
+                    br.BaseStream.Position += pos
+                End If
+            Loop
+            Return IsWMAFile
         Finally
             br.Close()
             stream.Dispose()
