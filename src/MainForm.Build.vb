@@ -324,7 +324,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Concatenates every listed input, in grid order, into a temp file, updating the progress bar
-    ''' as it goes, then moves the temp file onto MyOutputFileName and writes the merge log.
+    ''' as it goes, then moves the temp file onto MyOutputFileName and writes the merge log. When an
+    ''' input fails or the move does not happen, MergeCompleted is False and the build stops.
     ''' </summary>
     Private Sub MergeMP4Audio()
         Dim MyExitCode As Boolean
