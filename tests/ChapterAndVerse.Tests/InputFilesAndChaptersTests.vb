@@ -213,7 +213,7 @@ Public Class InputFilesAndChaptersTests
         OnChapters()
         Run(Sub(f) f.AddChapAtIntervalsButton.PerformClick())
         Run(Sub(f)
-                f.ChaptersGridView.Rows(1).Cells(2).Value = "A ""Quoted"" Name"
+                f.ChaptersGridView.Rows(1).Cells(f.CDGVChapterNameIndex).Value = "A ""Quoted"" Name"
                 f.UpdateChapterTrack()
             End Sub)
         Dim before = Chapters()
