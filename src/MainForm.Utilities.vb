@@ -109,7 +109,7 @@ Partial Public Class MainForm
 		unicodeBytes = unicode.GetBytes(InString)
 		asciiBytes = System.Text.Encoding.Convert(unicode, ascii, unicodeBytes)
 		
-		ReDim asciiChars(ascii.GetCharCount(asciiBytes, 0, asciiBytes.Length))
+		ReDim asciiChars(ascii.GetCharCount(asciiBytes, 0, asciiBytes.Length) - 1)
 		
 		ascii.GetChars(asciiBytes, 0, asciiBytes.Length, asciiChars, 0)
 		
@@ -133,7 +133,7 @@ Partial Public Class MainForm
 		unicodeBytes = unicode.GetBytes(InString)
 		asciiBytes = System.Text.Encoding.Convert(unicode, ascii, unicodeBytes)
 		
-		ReDim asciiChars(ascii.GetCharCount(asciiBytes, 0, asciiBytes.Length))
+		ReDim asciiChars(ascii.GetCharCount(asciiBytes, 0, asciiBytes.Length) - 1)
 		
 		ascii.GetChars(asciiBytes, 0, asciiBytes.Length, asciiChars, 0)
 		
@@ -156,7 +156,7 @@ Partial Public Class MainForm
 		unicodeBytes = unicode.GetBytes(InString)
 		utf8Bytes = System.Text.Encoding.Convert(unicode, utf8, unicodeBytes)
 		
-		ReDim utf8Chars(utf8.GetCharCount(utf8Bytes, 0, utf8Bytes.Length))
+		ReDim utf8Chars(utf8.GetCharCount(utf8Bytes, 0, utf8Bytes.Length) - 1)
 		
 		utf8.GetChars(utf8Bytes, 0, utf8Bytes.Length, utf8Chars, 0)
 		
@@ -361,7 +361,7 @@ Partial Public Class MainForm
 		Dim uniEncoding As New System.Text.UnicodeEncoding()
 		Dim utf8Encoding As New System.Text.UTF8Encoding()
 		Dim unicodeBytes As Byte() = System.Text.Encoding.Convert(utf8Encoding, uniEncoding, Bytes)
-		Dim unicodeChars(uniEncoding.GetCharCount(unicodeBytes, 0, unicodeBytes.Length)) As [Char]
+		Dim unicodeChars(uniEncoding.GetCharCount(unicodeBytes, 0, unicodeBytes.Length) - 1) As [Char]
 		uniEncoding.GetChars(unicodeBytes, 0, unicodeBytes.Length, unicodeChars, 0)
 		UTF8ByteArrayToUnicodeString = New String(unicodeChars)
 	End Function
