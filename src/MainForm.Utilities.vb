@@ -276,9 +276,8 @@ Partial Public Class MainForm
 	End Function
 	
 	''' <summary>
-	''' Keeps only the characters whose Asc value is 127 or below. Asc reads the character through
-	''' the system ANSI code page, not its Unicode code point. The characters that are removed are
-	''' gathered in AstralStr, which is never returned.
+	''' Keeps only the characters whose Unicode code point (AscW) is 127 or below. The characters
+	''' that are removed are gathered in AstralStr, which is never returned.
 	''' </summary>
 	Private Function StripChars(ByVal Str2clean As String) As String
 		Dim i As Long
@@ -293,7 +292,7 @@ Partial Public Class MainForm
 		AstralStr = ""
 		For i = 1 To MaxStringLength
 			MyChar = Mid(Str2clean, i, 1)
-			R = Asc(MyChar)
+			R = AscW(MyChar)
 			If R > 127 Then
 				AstralStr = AstralStr & MyChar
 			Else
@@ -305,7 +304,7 @@ Partial Public Class MainForm
 	End Function
 	
 	''' <summary>
-	''' Scans the characters with the same Asc test as StripChars and stops at the first one above
+	''' Scans the characters with the same AscW test as StripChars and stops at the first one above
 	''' 127. An empty string returns True.
 	''' </summary>
 	Private Function IsOnlyAscii(ByVal InString As String) As Boolean
@@ -319,7 +318,7 @@ Partial Public Class MainForm
         IsOnlyAscii = True
         For i = 1 To MaxStringLength
             MyChar = Mid(InString, i, 1)
-            R = Asc(MyChar)
+            R = AscW(MyChar)
             If R > 127 Then
                 IsOnlyAscii = False
                 Exit For
