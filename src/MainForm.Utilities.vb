@@ -14,9 +14,9 @@ Partial Public Class MainForm
 	
 	''' <summary>
 	''' Lists every access rule on the directory, including inherited ones, by account name, and
-	''' shows the list in a message box. The result becomes True as soon as any rule carries
-	''' FullControl or WriteData. The Allow or Deny type of a rule is only printed and does not
-	''' change the result.
+	''' shows the list in a message box. The result is True when an Allow rule for the current user
+	''' or one of the user's groups carries FullControl or WriteData, and no Deny rule for them
+	''' carries WriteData.
 	''' </summary>
 	Private Function HavePermissionsToDirectory(ByVal FullPathName As String) As Boolean
 		
@@ -26,6 +26,9 @@ Partial Public Class MainForm
         Dim FSR As System.Security.AccessControl.FileSystemAccessRule
 		Dim rules As System.Security.AccessControl.AuthorizationRuleCollection
 		Dim MyRes As String
+		Dim MyPrincipal As System.Security.Principal.WindowsPrincipal
+		Dim Applies As Boolean
+		Dim Denied As Boolean = False
 		
 		MyRes = ""
 		HavePermissionsToDirectory = False
@@ -34,6 +37,7 @@ Partial Public Class MainForm
             dsec = New System.IO.DirectoryInfo(FullPathName)
             ds = dsec.GetAccessControl
 			rules = ds.GetAccessRules(True, True, Type.GetType("System.Security.Principal.NTAccount"))
+			MyPrincipal = New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent)
 			For Each AcRule In rules
                 ' With Option Strict Off this is an implicit cast. Directory rules are
                 ' FileSystemAccessRule objects, so the FileSystemRights checks below can read
@@ -42,18 +46,21 @@ Partial Public Class MainForm
 				MyRes = MyRes & FSR.IdentityReference.Value & vbCrLf
 				MyRes = MyRes & "Access Control Type: "
 				MyRes = MyRes & IIf(FSR.AccessControlType = AccessControlType.Allow, "Allow", "Deny") & vbCrLf
+				' Only the rules for the current user or one of the user's groups count.
+				Applies = MyPrincipal.IsInRole(CType(FSR.IdentityReference.Translate(GetType(System.Security.Principal.SecurityIdentifier)), System.Security.Principal.SecurityIdentifier))
                 ' Each test masks the rule's rights with one flag. FullControl is a combination of
                 ' many bits, so it matches only when all of them are present.
                 If (FSR.FileSystemRights And FileSystemRights.FullControl) = FileSystemRights.FullControl Then
                     MyRes = MyRes & "FullControl" & vbCrLf
-                    HavePermissionsToDirectory = True
+                    If Applies And FSR.AccessControlType = AccessControlType.Allow Then HavePermissionsToDirectory = True
                 End If
                 If (FSR.FileSystemRights And FileSystemRights.ReadData) = FileSystemRights.ReadData Then
                     MyRes = MyRes & "ReadData" & vbCrLf
                 End If
                 If (FSR.FileSystemRights And FileSystemRights.WriteData) = FileSystemRights.WriteData Then
                     MyRes = MyRes & "WriteData" & vbCrLf
-                    HavePermissionsToDirectory = True
+                    If Applies And FSR.AccessControlType = AccessControlType.Allow Then HavePermissionsToDirectory = True
+                    If Applies And FSR.AccessControlType = AccessControlType.Deny Then Denied = True
                 End If
                 ' FileSystemRights.ListDirectory has the same bit value as ReadData, so this test
                 ' reports ListDirectory whenever ReadData is set.
@@ -64,6 +71,8 @@ Partial Public Class MainForm
                     MyRes = MyRes & "ExecuteFile" & vbCrLf
                 End If
             Next
+            ' A Deny rule takes precedence over any Allow rule.
+            If Denied Then HavePermissionsToDirectory = False
         Catch
             ' Any failure, such as a missing path or access denied while reading the ACL, gives
             ' False. The message box then shows only "Error".
