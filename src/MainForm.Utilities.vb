@@ -84,9 +84,10 @@ Partial Public Class MainForm
 	End Function
 	
 	''' <summary>
-	''' Returns True when a code-access demand for write permission on the path succeeds. Only a
-	''' SecurityException is caught. A malformed path makes the FileIOPermission constructor throw
-	''' before the Try, and that error reaches the caller.
+	''' Returns True when a code-access demand for write permission on the path succeeds and a file
+	''' can be created in the directory. A SecurityException, an access refusal or an I/O error gives
+	''' False. A malformed path makes the FileIOPermission constructor throw before the Try, and that
+	''' error reaches the caller.
 	''' </summary>
 	Private Function CanWriteToDirectory(ByVal FullPath As String) As Boolean
 		Dim ss As System.Security.Permissions.FileIOPermission
@@ -96,8 +97,13 @@ Partial Public Class MainForm
 		
 		Try 
 			ss.Demand()
+			' A full-trust program passes every demand, so a file that deletes itself on close tests
+			' the directory's own rights.
+			IO.File.Create(IO.Path.Combine(FullPath, IO.Path.GetRandomFileName), 1, IO.FileOptions.DeleteOnClose).Close()
 			CanWriteToDirectory = True
 		Catch ex As Security.SecurityException
+			Console.WriteLine(ex.Message)
+		Catch ex As Exception When TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is IO.IOException
 			Console.WriteLine(ex.Message)
 		End Try
 	End Function
