@@ -221,9 +221,9 @@ Partial Public Class MainForm
 	End Function
 	
 	''' <summary>
-	''' Unlike PointerToString, this never measures the string. It always copies exactly 1024 bytes
-	''' from the address, then chooses a decoder by the same byte-order-mark test. The decoded
-	''' result covers the whole 1024-byte buffer.
+	''' Measures the string up to its terminating null, in bytes, or in UTF-16 code units when it
+	''' starts with a byte-order mark, copies only those bytes, then chooses a decoder by the same
+	''' byte-order-mark test as PointerToString.
 	''' </summary>
 	Public Function ChapterTitlePtrToString(ByVal lpStringA As Int64) As String
 		Dim MyStr As String
@@ -233,12 +233,19 @@ Partial Public Class MainForm
 		MyStr = ""
 		Try
 			If lpStringA > 0 Then
-				ByteSize = 1024
+				ByteSize = lstrlenA(CType(lpStringA, IntPtr))
+				' A UTF-16 title has zero bytes inside it, so after its byte-order mark it is measured
+				' in 16-bit units up to its two-byte null.
+				ReDim MyBuffer(1)
+				If ByteSize >= 2 Then
+					Runtime.InteropServices.Marshal.Copy(CType(lpStringA, IntPtr), MyBuffer, 0, 2)
+					If (MyBuffer(0) = 255 And MyBuffer(1) = 254) Or (MyBuffer(0) = 254 And MyBuffer(1) = 255) Then ByteSize = lstrlenW(CType(lpStringA, IntPtr)) * 2
+				End If
 				ReDim MyBuffer(ByteSize - 1)
 				Runtime.InteropServices.Marshal.Copy(CType(lpStringA, IntPtr), MyBuffer, 0, ByteSize)
-				If MyBuffer(0) = 255 And MyBuffer(1) = 254 Then
+				If MyBuffer.Length > 1 AndAlso (MyBuffer(0) = 255 And MyBuffer(1) = 254) Then
                     MyStr = UTF16LEByteArrayToStr(MyBuffer)
-				ElseIf MyBuffer(0) = 254 And MyBuffer(1) = 255 Then
+				ElseIf MyBuffer.Length > 1 AndAlso (MyBuffer(0) = 254 And MyBuffer(1) = 255) Then
                     MyStr = UTF16BEByteArrayToStr(MyBuffer)
 				Else
                     MyStr = UTF8ByteArrayToStr(MyBuffer)

@@ -1,13 +1,15 @@
 /* Stand-in for the Windows kernel32.dll and user32.dll entry points that the program calls
  * (built as libkernel32.so and libuser32.so): a plain stand-in of the OS so the program's own code
- * runs under Mono; not the real Windows API. lstrlenA counts for real, LoadLibrary/FreeLibrary
- * load and free for real (dlopen/dlclose), and the window calls answer "no window". */
+ * runs under Mono; not the real Windows API. lstrlenA and lstrlenW count for real,
+ * LoadLibrary/FreeLibrary load and free for real (dlopen/dlclose), and the window calls answer
+ * "no window". */
 #include <dlfcn.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 
 int lstrlenA(const char *s) { return s ? (int)strlen(s) : 0; }
+int lstrlenW(const unsigned short *s) { int n = 0; while (s && s[n]) n++; return n; }
 
 /* Directory of the running program: the first ".exe" argument on Mono's command line. */
 static void exedir(char *dir, size_t n)
