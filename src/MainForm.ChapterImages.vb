@@ -758,8 +758,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Loads the file into the first QuickTime control and fills the metadata fields from the
-    ''' movie's annotations, writing any artwork to a temporary file first; genre, track and disc
-    ''' fields end up blank on this path.
+    ''' movie's annotations, writing any artwork to a temporary file first; album artist, grouping,
+    ''' year, genre, track and disc fields end up blank on this path.
     ''' </summary>
     Private Sub GetAnnotationsQT(ByVal filename As String)
         ' Get annotations from non-updated m4b files opened by QTControl
@@ -805,14 +805,13 @@ Partial Public Class MainForm
                 ComposerTextBox.Text = GetAnnotation(MyMovie, 1635087464)
                 CommentsTextBox.Text = GetAnnotation(MyMovie, 1668115828)
                 NameTextBox.Text = GetAnnotation(MyMovie, 1851878757)
-                ' Hack for AlbumArtist
-                AlbumArtistTextBox.Text = GetAnnotation(MyMovie, 1634493037)
+                ' AlbumArtist, Grouping and Year have no annotation read here, so they stay blank
+                ' instead of taking the album name
+                AlbumArtistTextBox.Text = ""
 
-                ' Hack for Grouping
-                GroupingTextBox.Text = GetAnnotation(MyMovie, 1634493037)
+                GroupingTextBox.Text = ""
 
-                ' Hack for Year
-                YearTextBox.Text = GetAnnotation(MyMovie, 1634493037)
+                YearTextBox.Text = ""
                 ' These lines read the same keys again and write the same fields a second time,
                 ' leaving each field as it was set above.
                 CommentsTextBox.Text = GetAnnotation(MyMovie, 1668115828)
