@@ -1086,17 +1086,18 @@ Public Class iTEncoder
 
 #Region " UpdateParametersNeeded "
     ''' <summary>
-    ''' Returns False only when the preference file was read (slot 0 is 1) and all seven
+    ''' Returns False only when the preference file was read (slot 0 is 1) and all eight
     ''' requested values equal the stored ones. A missing file or unrecognised data always
     ''' reports that an update is needed. The stored flags go through CBool, so any non-zero
     ''' byte counts as True. Reading goes through AddAACNodes, so this check can itself rewrite
     ''' the file.
     ''' </summary>
-    Public Function UpdateParametersNeeded(ByVal AACPreset As Integer, ByVal StereoBitrateIndex As Integer, ByVal SampleRateIndex As Integer, ByVal ChannelsIndex As Integer, ByVal UseVBR As Boolean, ByVal OptimizeForVoice As Boolean, ByVal UseHE As Boolean) As Boolean
+    Public Function UpdateParametersNeeded(ByVal AACPreset As Integer, ByVal MonoBitrateIndex As Integer, ByVal StereoBitrateIndex As Integer, ByVal SampleRateIndex As Integer, ByVal ChannelsIndex As Integer, ByVal UseVBR As Boolean, ByVal OptimizeForVoice As Boolean, ByVal UseHE As Boolean) As Boolean
         Dim RetVal As Boolean = True
         Dim AACSettingsForControls() As Integer = GetEncoderSettingsForControls()
         If AACSettingsForControls(0) = 1 Then
             If AACPreset = AACSettingsForControls(1) And _
+                MonoBitrateIndex = AACSettingsForControls(8) And _
                 StereoBitrateIndex = AACSettingsForControls(2) And _
                 SampleRateIndex = AACSettingsForControls(3) And _
                 ChannelsIndex = AACSettingsForControls(4) And _
@@ -1138,7 +1139,7 @@ Public Class iTEncoder
 
             ' Takes control indexes, not values. When the file already matches, nothing is
             ' written and iTunes is not touched.
-            If UpdateParametersNeeded(AACPreset, StereoBitrate, SampleRate, Channels, UseVBR, OptimizeForVoice, UseHE) = False Then
+            If UpdateParametersNeeded(AACPreset, MonoBitrate, StereoBitrate, SampleRate, Channels, UseVBR, OptimizeForVoice, UseHE) = False Then
                 Return True
             End If
 
@@ -1197,7 +1198,7 @@ Public Class iTEncoder
                 ' The read-back compares against the same indexes. Any difference yields
                 ' False, including a write that failed quietly inside
                 ' UpdateAACEncoderParameters.
-                If UpdateParametersNeeded(AACPreset, StereoBitrate, SampleRate, Channels, UseVBR, OptimizeForVoice, UseHE) Then
+                If UpdateParametersNeeded(AACPreset, MonoBitrate, StereoBitrate, SampleRate, Channels, UseVBR, OptimizeForVoice, UseHE) Then
                     RetVal = False
                 Else : RetVal = True
                 End If
@@ -1978,6 +1979,7 @@ qit:
     '     5   VBRMode             Integer  <0>
     '     6   Optimize            Integer  <0>
     '     7   HEAAC               Integer  <0>
+    '     8   MonoBitrate index   Integer  <0>
 
     Public Function GetEncoderSettingsForControls() As Integer()
 
@@ -1991,8 +1993,9 @@ qit:
         Dim Optimize As Integer = 0
         Dim VBRMode As Integer = 0
         Dim HEAAC As Integer = 0
+        Dim MonoBrIndex As Integer = 0
 
-        Dim Output(7) As Integer
+        Dim Output(8) As Integer
         Output(0) = 0
         Output(1) = 0
         Output(2) = 0
@@ -2001,6 +2004,7 @@ qit:
         Output(5) = 0
         Output(6) = 0
         Output(7) = 0
+        Output(8) = 0
 
         Try
 
@@ -2089,6 +2093,9 @@ qit:
                             Case 320000 : MonoBr = 16
                             Case Else : MonoBr = 0
                         End Select
+                        ' The stored mono bitrate's index in AACMonoBitRates; an unlisted value
+                        ' gives -1, which matches no requested index.
+                        MonoBrIndex = Array.IndexOf(AACMonoBitRates, CInt(BitConverter.ToUInt32(mybytes, MonoBitrateStartIndex)))
 
                         ' Maps the stored sample rate to its AACSampleRates index: 44100 gives
                         ' 8, and an unlisted rate gives 0 (Auto).
@@ -2127,6 +2134,7 @@ qit:
                 Output(5) = VBRMode
                 Output(6) = Optimize
                 Output(7) = HEAAC
+                Output(8) = MonoBrIndex
 
 
             Catch ex As Exception
