@@ -403,9 +403,8 @@ Partial Public Class MainForm
 
 	''' <summary>
 	''' Saves the project to sFileName. Chapter errors are checked before the writer is created, so
-	''' a refused save leaves any existing file untouched. The result is replaced with an error
-	''' message only when an exception is caught, so a save refused for chapter errors returns the
-	''' same value as a successful one.
+	''' a refused save leaves any existing file untouched. A successful save returns ""; a save
+	''' refused for chapter errors or stopped by an exception returns the message it has shown.
 	''' </summary>
 	Private Function WriteProjectXML(ByVal sFileName As String) As String
 		Dim MyXmlTextWriter As XmlTextWriter = Nothing
@@ -423,6 +422,7 @@ Partial Public Class MainForm
 				MyResponse &= "Correct all chapter errors" & ControlChars.CrLf
 				MyResponse &= "before saving project data." & ControlChars.CrLf
 				MessageBoxEx.MyMsgBox(MyResponse, MsgBoxStyle.Critical, "Project Save Error")
+				WriteProjectXML = MyResponse
 				StatusBarLabel.Text = "Ready"
 				Application.DoEvents()
 				Exit Function
@@ -617,12 +617,13 @@ Partial Public Class MainForm
 			OpenedProjectFile = sFileName
 			Me.Text = "Chapter and Verse - " & System.IO.Path.GetFileNameWithoutExtension(sFileName)
 		Catch ex As Exception
-			' Any exception, including MD5 or cover-file errors, becomes the returned message
-			' instead of propagating.
+			' Any exception, including MD5 or cover-file errors, is shown and becomes the returned
+			' message instead of propagating.
 			WriteProjectXML = "The following error occurred: " & ex.Message
 			If MyXmlTextWriter IsNot Nothing Then
 				MyXmlTextWriter.Close()
 			End If
+			MessageBoxEx.MyMsgBox(WriteProjectXML, MsgBoxStyle.Critical, "Project Save Error")
 		End Try
 	End Function
 

@@ -581,11 +581,13 @@ Partial Public Class MainForm
 
                 Dim myresult As DialogResult = SaveFileDialog1.ShowDialog(Me)
                 If myresult = Windows.Forms.DialogResult.OK Then
-                    ' The string WriteProjectXML returns is not checked, so True is returned
-                    ' whenever the dialog was confirmed.
+                    ' WriteProjectXML returns "" once the file is written, and otherwise the
+                    ' error it has shown; the project then stays unsaved.
                     Dim mystring As String = WriteProjectXML(SaveFileDialog1.FileName)
-                    SaveProjectFile = True
-                    ProjectDirty = False
+                    If mystring = "" Then
+                        SaveProjectFile = True
+                        ProjectDirty = False
+                    End If
                 End If
 
             Else
@@ -600,10 +602,12 @@ Partial Public Class MainForm
                 Delay(0.2)
                 StatusBarLabel.Text = "Ready"
                 Application.DoEvents()
-                SaveProjectFile = True
-                ' Clearing the flag means the next open or close does not ask about unsaved
-                ' changes.
-                ProjectDirty = False
+                If myString = "" Then
+                    SaveProjectFile = True
+                    ' Clearing the flag means the next open or close does not ask about unsaved
+                    ' changes.
+                    ProjectDirty = False
+                End If
 
             End If
 
@@ -678,13 +682,15 @@ Partial Public Class MainForm
                 ' Added to the recent list before it is written.
                 theMRUList.Add(SaveFileDialog1.FileName)
                 Dim mystring As String = WriteProjectXML(SaveFileDialog1.FileName)
-                SaveProjectAsFile = True
-                ' Marks a project as open, so a later unsaved-changes prompt saves through
-                ' SaveProjectFile instead of asking for a location again.
-                ExistingProjectOpen = True
-                ' Used in the save prompt. For example, "Book.cvp" gives: the "Book" project.
-                CurrentProjectName = "the """ & Path.GetFileNameWithoutExtension(SaveFileDialog1.FileName) & """ project"
-                ProjectDirty = False
+                If mystring = "" Then
+                    SaveProjectAsFile = True
+                    ' Marks a project as open, so a later unsaved-changes prompt saves through
+                    ' SaveProjectFile instead of asking for a location again.
+                    ExistingProjectOpen = True
+                    ' Used in the save prompt. For example, "Book.cvp" gives: the "Book" project.
+                    CurrentProjectName = "the """ & Path.GetFileNameWithoutExtension(SaveFileDialog1.FileName) & """ project"
+                    ProjectDirty = False
+                End If
             End If
         Else
             Dim sMessage As String = "No Project Data to Save." & vbCrLf

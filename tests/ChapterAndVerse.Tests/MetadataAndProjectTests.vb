@@ -108,13 +108,19 @@ Public Class MetadataAndProjectTests
 
     <Fact>
     Public Sub ProjectWithoutInputFilesOpensAsSaved()
-        Dim project = Path.Combine(Path.GetTempPath(), "cv-tests", "metadata-only.cvp")
+        Dim folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "cv-tests", "metadata-only")).FullName
+        Dim project = Path.Combine(folder, "metadata-only.cvp")
         Answering("No", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick()))
         Run(Sub(f) f.NameTextBox.Text = "Only Metadata")
         CallMember("WriteProjectXML", project)
         Answering("No", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick()))
         Assert.Empty(Answering("OK", Sub() CallMember("OpenProject", project)))
         Assert.Equal("Only Metadata|Chapter and Verse - metadata-only", Run(Function(f) f.NameTextBox.Text & "|" & f.Text))
+        ' A save that cannot be written says so and leaves the project unsaved.
+        Directory.Delete(folder, True)
+        Run(Sub(f) f.NameTextBox.Text = "Changed")
+        Assert.Contains("Project Save Error", Answering("OK", Sub() Assert.False(CBool(CallMember("SaveProjectFile")))).Single())
+        Assert.Contains("Save Modified Project?", Answering("Cancel", Sub() Run(Sub(f) f.NewProjectToolStripMenuItem.PerformClick())).First())
     End Sub
 
     <Fact>
