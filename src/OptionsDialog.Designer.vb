@@ -1474,7 +1474,6 @@ Partial Class OptionsDialog
         '
         'MaxResultsRecordsNumericUpDown
         '
-        Me.MaxResultsRecordsNumericUpDown.DataBindings.Add(New System.Windows.Forms.Binding("Value", My.MySettings.Default, "CoverArtMaxSize", True, System.Windows.Forms.DataSourceUpdateMode.OnPropertyChanged))
         Me.MaxResultsRecordsNumericUpDown.Increment = New Decimal(New Integer() {10, 0, 0, 0})
         Me.MaxResultsRecordsNumericUpDown.Location = New System.Drawing.Point(375, 16)
         Me.MaxResultsRecordsNumericUpDown.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
